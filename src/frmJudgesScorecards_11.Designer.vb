@@ -1,0 +1,158 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmJudgesScorecards_11
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.btnCalculate = New System.Windows.Forms.Button()
+        Me.btnSave = New System.Windows.Forms.Button()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.pnContainer = New System.Windows.Forms.Panel()
+        Me.btnAutoFill = New System.Windows.Forms.Button()
+        Me.btnTestJudgeScores = New System.Windows.Forms.Button()
+        Me.timerTestJudges = New System.Windows.Forms.Timer(Me.components)
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnCancel.Location = New System.Drawing.Point(985, 318)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(100, 36)
+        Me.btnCancel.TabIndex = 7
+        Me.btnCancel.Text = "&Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
+        '
+        'btnCalculate
+        '
+        Me.btnCalculate.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnCalculate.Image = My.Resources.Resources.calc
+        Me.btnCalculate.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.btnCalculate.Location = New System.Drawing.Point(1091, 318)
+        Me.btnCalculate.Name = "btnCalculate"
+        Me.btnCalculate.Padding = New System.Windows.Forms.Padding(15, 0, 0, 0)
+        Me.btnCalculate.Size = New System.Drawing.Size(127, 36)
+        Me.btnCalculate.TabIndex = 5
+        Me.btnCalculate.Text = "&Calculate"
+        Me.btnCalculate.UseVisualStyleBackColor = True
+        '
+        'btnSave
+        '
+        Me.btnSave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnSave.Enabled = False
+        Me.btnSave.Image = My.Resources.Resources.submit
+        Me.btnSave.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.btnSave.Location = New System.Drawing.Point(1224, 318)
+        Me.btnSave.Name = "btnSave"
+        Me.btnSave.Padding = New System.Windows.Forms.Padding(15, 0, 0, 0)
+        Me.btnSave.Size = New System.Drawing.Size(114, 36)
+        Me.btnSave.TabIndex = 6
+        Me.btnSave.Text = "&Submit"
+        Me.btnSave.UseVisualStyleBackColor = True
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GroupBox1.Controls.Add(Me.pnContainer)
+        Me.GroupBox1.Location = New System.Drawing.Point(7, 0)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(1331, 312)
+        Me.GroupBox1.TabIndex = 4
+        Me.GroupBox1.TabStop = False
+        '
+        'pnContainer
+        '
+        Me.pnContainer.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.pnContainer.AutoScroll = True
+        Me.pnContainer.Location = New System.Drawing.Point(7, 14)
+        Me.pnContainer.Name = "pnContainer"
+        Me.pnContainer.Size = New System.Drawing.Size(1316, 293)
+        Me.pnContainer.TabIndex = 0
+        '
+        'btnAutoFill
+        '
+        Me.btnAutoFill.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnAutoFill.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnAutoFill.Location = New System.Drawing.Point(7, 318)
+        Me.btnAutoFill.Name = "btnAutoFill"
+        Me.btnAutoFill.Size = New System.Drawing.Size(220, 36)
+        Me.btnAutoFill.TabIndex = 8
+        Me.btnAutoFill.Text = "Auto-Fill Unplaced Athletes"
+        Me.btnAutoFill.UseVisualStyleBackColor = True
+        '
+        'btnTestJudgeScores
+        '
+        Me.btnTestJudgeScores.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnTestJudgeScores.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnTestJudgeScores.Location = New System.Drawing.Point(233, 318)
+        Me.btnTestJudgeScores.Name = "btnTestJudgeScores"
+        Me.btnTestJudgeScores.Size = New System.Drawing.Size(155, 36)
+        Me.btnTestJudgeScores.TabIndex = 9
+        Me.btnTestJudgeScores.Text = "Test Judge Scores..."
+        Me.btnTestJudgeScores.UseVisualStyleBackColor = True
+        '
+        'timerTestJudges
+        '
+        Me.timerTestJudges.Interval = 1000
+        '
+        'frmJudgesScorecards_11
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 20.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.btnCancel
+        Me.ClientSize = New System.Drawing.Size(1346, 366)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.btnTestJudgeScores)
+        Me.Controls.Add(Me.btnAutoFill)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnCalculate)
+        Me.Controls.Add(Me.btnSave)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Font = New System.Drawing.Font("Segoe UI", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmJudgesScorecards_11"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.Text = "Calculate Scores"
+        Me.GroupBox1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnCalculate As System.Windows.Forms.Button
+    Friend WithEvents btnSave As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents pnContainer As System.Windows.Forms.Panel
+    Friend WithEvents btnAutoFill As System.Windows.Forms.Button
+    Friend WithEvents btnTestJudgeScores As System.Windows.Forms.Button
+    Friend WithEvents timerTestJudges As System.Windows.Forms.Timer
+End Class
