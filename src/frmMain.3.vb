@@ -326,7 +326,7 @@ Partial Public Class frmMain
     ''' once an event file is loaded. With bLockControl False, it skips the highlight, selection and
     ''' panel switch, and only refilters and restyles the grid.
     ''' </summary>
-    Public Sub pnMenu_Athletes_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False, Optional bLockControl As Boolean = True)
+    Public Sub pnMenu_Athletes_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False, Optional bLockControl As Boolean = True) Handles pnMenu_Athletes.MouseClick
         Dim bDisplayPnNow As Boolean
         bDisplayPnNow = False
         If e IsNot Nothing Then
@@ -386,7 +386,7 @@ Partial Public Class frmMain
     ''' number, height, status styling and athlete count. Unlike the other two menus, this path does
     ''' not call FilterCurrentGrid.
     ''' </summary>
-    Public Sub pnMenu_Classes_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False, Optional bLockControl As Boolean = True)
+    Public Sub pnMenu_Classes_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False, Optional bLockControl As Boolean = True) Handles pnMenu_Classes.MouseClick
         Dim slClassCount As New SortedList
         Dim bDisplayPnNow As Boolean
         bDisplayPnNow = False
@@ -498,7 +498,7 @@ Partial Public Class frmMain
     ''' Same flow as the athletes menu, but for the registrations grid: the gating, the forced call
     ''' and bLockControl all behave the same way.
     ''' </summary>
-    Public Sub pnMenu_Registrations_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False, Optional bLockControl As Boolean = True)
+    Public Sub pnMenu_Registrations_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False, Optional bLockControl As Boolean = True) Handles pnMenu_Registrations.MouseClick
         Dim bDisplayPnNow As Boolean
         bDisplayPnNow = False
         If e IsNot Nothing Then

@@ -250,7 +250,7 @@ Partial Public Class frmMain
     ''' Acts only on a left click while no event is loaded. It passes the click to the menu handler,
     ''' which calls OpenBrideliaEventFile.
     ''' </summary>
-    Private Sub pnDefaultDisplay_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs, Optional ByVal bForce As Boolean = False)
+    Private Sub pnDefaultDisplay_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs, Optional ByVal bForce As Boolean = False) Handles pnDefaultDisplay.MouseClick
 
         'Click empty display region initiates OpenBrideliaEventFileToolStripMenuItem
         If bEventFileLoaded = False And e.Button = System.Windows.Forms.MouseButtons.Left Then

@@ -177,7 +177,7 @@ Partial Public Class frmMain
     ''' refreshes the toolbar and shows pnDefaultDisplay. Code can call it directly with e as
     ''' Nothing. It then resets only when bForce is True; with bForce False it does nothing.
     ''' </summary>
-    Public Sub pbEventLogo_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False)
+    Public Sub pbEventLogo_MouseClick(sender As Object, e As MouseEventArgs, Optional bForce As Boolean = False) Handles pbEventLogo.MouseClick
         ' A Nothing event means a call from code rather than a real mouse click, so e.Button must
         ' not be read.
         If e Is Nothing Then

@@ -183,12 +183,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Declare Auto Function SendMessage Lib "user32.dll" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As COPYDATASTRUCT) As Integer
     ''' <summary>
-    ''' 74 is the Windows value of WM_COPYDATA, so a message sent with it must carry a
-    ''' COPYDATASTRUCT in lParam.
-    ''' </summary>
-    Private Const WM_COPYDATA As Integer = 74
-
-    ''' <summary>
     ''' A fixed text prefix kept with the message declarations; as a Const it is compiled in and
     ''' cannot change at run time.
     ''' </summary>

@@ -1,0 +1,69 @@
+Imports System.Collections.Concurrent
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs test code on one STA thread, the way the program runs on its UI thread, so that the
+''' default form instances (My.Forms) the program's code reaches are the ones the tests made.
+''' </summary>
+Public Module Ui
+    Private ReadOnly qWork As New BlockingCollection(Of Action)
+    Private thUi As Thread
+
+    Public Sub Run(ByVal work As Action)
+        If thUi Is Nothing Then
+            thUi = New Thread(Sub()
+                                  For Each a In qWork.GetConsumingEnumerable()
+                                      a()
+                                  Next
+                              End Sub)
+            thUi.IsBackground = True
+            thUi.SetApartmentState(ApartmentState.STA)
+            thUi.Start()
+        End If
+        Dim exFailed As Exception = Nothing
+        Dim evDone As New ManualResetEventSlim(False)
+        qWork.Add(Sub()
+                      Try
+                          work()
+                      Catch ex As Exception
+                          exFailed = ex
+                      Finally
+                          evDone.Set()
+                      End Try
+                  End Sub)
+        If Not evDone.Wait(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("UI work did not finish")
+        If exFailed IsNot Nothing Then Throw New Exception(exFailed.Message, exFailed)
+    End Sub
+
+    ''' <summary>The program's main window, the default instance its code reaches, shown so Load runs.</summary>
+    Public Function MainForm() As ValroDex.frmMain
+        Dim fm = Global.ValroDex.My.MyProject.Forms.frmMain
+        If Not fm.Visible Then fm.Show()
+        Application.DoEvents()
+        Return fm
+    End Function
+
+    ''' <summary>Calls a Private member of a form, as the program's own handlers do.</summary>
+    Public Function CallPrivate(ByVal target As Object, ByVal strName As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    ''' <summary>Closes the next modal window that opens (a MessageBox or dialog), after recording its text.</summary>
+    Public Function CloseNextDialog(Optional ByVal result As DialogResult = DialogResult.OK) As Func(Of String)
+        Dim strSeen As String = Nothing
+        Dim tm As New System.Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tm.Tick, Sub()
+                                Dim fmTop = Form.ActiveForm
+                                If fmTop IsNot Nothing AndAlso fmTop.Modal Then
+                                    strSeen = fmTop.Text & "|" & String.Join("|", fmTop.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                    fmTop.DialogResult = result
+                                    tm.Stop()
+                                End If
+                            End Sub
+        tm.Start()
+        Return Function() strSeen
+    End Function
+End Module
