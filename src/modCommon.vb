@@ -1366,7 +1366,7 @@ Public Module modCommon
         LoadMenuFont(oStyle)
 
         'Return Menu Font
-        LoadMWFont = New Font(fntColMW.Families(0), iSize, oStyle)
+        LoadMWFont = New Font(fntColMW.Families(0).Name, iSize, oStyle)
 
     End Function
 
@@ -1417,7 +1417,7 @@ Public Module modCommon
         col.AddMemoryFont(p, My.Resources.MW_Font.Length)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(p)
 
-        LoadFont = New Font(col.Families(0), size, style)
+        LoadFont = New Font(col.Families(0).Name, size, style)
 
     End Function
 
