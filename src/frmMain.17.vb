@@ -15,7 +15,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub SendToBridelia()
 
-        Dim strEventFileSpec As String = ""
         Dim strContestCode As String = ""
         Dim strContestName As String = ""
         Dim strOrganizationCode As String = ""

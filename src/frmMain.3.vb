@@ -210,6 +210,11 @@ Partial Public Class frmMain
         SetGridDoubleBuffered(gridAthletes)
         SetGridDoubleBuffered(gridClasses)
         SetGridDoubleBuffered(gridRegistrations)
+        ' Mono rebinds a grid when its window is created and then drops the columns it did not
+        ' generate, so each grid gets its window now, before LoadData binds it.
+        For Each dgv As DataGridView In {gridAthletes, gridClasses, gridRegistrations}
+            Call dgv.Handle.ToInt64()
+        Next
 
         pnMenu_Athletes.Cursor = Cursors.Default
         pnMenu_Classes.Cursor = Cursors.Default

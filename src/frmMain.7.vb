@@ -144,7 +144,7 @@ Partial Public Class frmMain
             .RowsDefaultCellStyle.BackColor = Color.White
             .AlternatingRowsDefaultCellStyle.BackColor = colTableAlternatingRow
             .RowHeadersVisible = True
-            .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders)
+            If .Rows.Count > 0 Then .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders) ' Mono throws on an empty grid
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
             .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             ' Header height is twice iMenuFontColHdrSize and cannot change afterwards.

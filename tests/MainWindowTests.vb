@@ -2,6 +2,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub MainWindowLoadsWithNoEventFile()
         Ui.Run(Sub()
+                   EventFiles.CloseMainWindow(Ui.MainForm())
                    Dim fm = Ui.MainForm()
                    Assert.Equal("Bridelia Statistician", fm.Text)
                    Assert.Null(fm.cnEventFile)

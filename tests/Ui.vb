@@ -51,19 +51,34 @@ Public Module Ui
         Return target.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
     End Function
 
-    ''' <summary>Closes the next modal window that opens (a MessageBox or dialog), after recording its text.</summary>
-    Public Function CloseNextDialog(Optional ByVal result As DialogResult = DialogResult.OK) As Func(Of String)
-        Dim strSeen As String = Nothing
+    ''' <summary>Runs an action on the next modal window that opens (a MessageBox or a dialog).</summary>
+    Public Sub OnNextDialog(ByVal act As Action(Of Form))
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 300}
         AddHandler tm.Tick, Sub()
                                 Dim fmTop = Form.ActiveForm
-                                If fmTop IsNot Nothing AndAlso fmTop.Modal Then
-                                    strSeen = fmTop.Text & "|" & String.Join("|", fmTop.Controls.Cast(Of Control).Select(Function(c) c.Text))
-                                    fmTop.DialogResult = result
+                                If fmTop IsNot Nothing AndAlso fmTop.Modal AndAlso fmTop.Tag IsNot "handled" Then
+                                    fmTop.Tag = "handled"
                                     tm.Stop()
+                                    act(fmTop)
                                 End If
                             End Sub
         tm.Start()
+    End Sub
+
+    ''' <summary>Closes the next modal window that opens, after recording its text.</summary>
+    Public Function CloseNextDialog(Optional ByVal result As DialogResult = DialogResult.OK) As Func(Of String)
+        Dim strSeen As String = Nothing
+        OnNextDialog(Sub(fmTop)
+                         ' Mono's MessageBox draws its text itself and keeps it in msgbox_text.
+                         Dim fiText = fmTop.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                         strSeen = fmTop.Text & "|" & If(fiText IsNot Nothing, fiText.GetValue(fmTop), "") & "|" & String.Join("|", fmTop.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                         fmTop.DialogResult = result
+                     End Sub)
         Return Function() strSeen
     End Function
+
+    ''' <summary>Raises a control's event as the user's action would (OnMouseClick, OnDragDrop...).</summary>
+    Public Sub Raise(ByVal ctl As Control, ByVal strOnEvent As String, ByVal args As EventArgs)
+        CallPrivate(ctl, strOnEvent, args)
+    End Sub
 End Module
