@@ -436,7 +436,7 @@ Partial Public Class frmMain
                             .cbCountry.Visible = True
                             .Height = 580
                             If bIFBBProMode And bNPCAdminMode Then
-                                If ProAthleteHeight(gridAthletes.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
+                                If ProAthleteHeight(gridRegistrations.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
                                     .Height = .Height + .gbHeight.Height
                                     .gbHeight.Visible = True
                                 End If
@@ -449,7 +449,7 @@ Partial Public Class frmMain
                             .Height = 565 - (.cbCountry.Height + 5)
                             'don't display the heights group in national/veteran mode...
                             If bIFBBProMode And bNPCAdminMode Then
-                                If ProAthleteHeight(gridAthletes.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
+                                If ProAthleteHeight(gridRegistrations.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
                                     .Height = .Height + .gbHeight.Height
                                     .gbHeight.Visible = True
                                 End If

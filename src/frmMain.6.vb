@@ -118,7 +118,8 @@ Partial Public Class frmMain
                     .Add("RecordStatus")
                     .Add("Athlete_Notes")
                     .Add("Processed")
-                    .Add("ProcessedImage", GetType(System.Drawing.Image))
+                    ' Bitmap, not Image: Mono's grid makes an image column only for a Bitmap column.
+                    .Add("ProcessedImage", GetType(System.Drawing.Bitmap))
                 End With
 
                 ' Ordering by name means the first registration read for each person supplies that
@@ -228,6 +229,8 @@ Partial Public Class frmMain
                     End Try
                 End If
 
+                ' Mono drops a grid's columns when it is bound again with AutoGenerateColumns off.
+                gridAthletes.AutoGenerateColumns = True
                 gridAthletes.DataSource = dtAthletes
 
                 ' Cleared so that a stale filter for this grid does not survive the reload.
@@ -366,6 +369,7 @@ Partial Public Class frmMain
 
                 Next
 
+                gridClasses.AutoGenerateColumns = True
                 gridClasses.DataSource = dtClasses
 
                 ' A full reload only styles the grid. A partial reload goes through the Classes
@@ -432,11 +436,12 @@ Partial Public Class frmMain
                     .Add("ShowSortOrder")
                     .Add("RecordStatus")
                     .Add("Processed")
-                    .Add("ProcessedImage", GetType(System.Drawing.Image))
+                    ' Bitmap, not Image: Mono's grid makes an image column only for a Bitmap column.
+                    .Add("ProcessedImage", GetType(System.Drawing.Bitmap))
                     .Add("ValroDex_Overall")
-                    .Add("ValroDex_Overall_Image", GetType(System.Drawing.Image))
+                    .Add("ValroDex_Overall_Image", GetType(System.Drawing.Bitmap))
                     .Add("MW_IFBB_Pro")
-                    .Add("MW_IFBB_Pro_Image", GetType(System.Drawing.Image))
+                    .Add("MW_IFBB_Pro_Image", GetType(System.Drawing.Bitmap))
                 End With
 
                 ' POPULATE ATHLETE DATA
@@ -522,6 +527,7 @@ Partial Public Class frmMain
                     End Try
                 End If
 
+                gridRegistrations.AutoGenerateColumns = True
                 gridRegistrations.DataSource = dtRegistrations
 
                 slCurrentFilter("REGISTRATIONS") = ""

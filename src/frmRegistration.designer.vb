@@ -138,7 +138,6 @@ Partial Class frmRegistration
         'btnMemberLookup
         '
         Me.btnMemberLookup.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnMemberLookup.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnMemberLookup.Location = New System.Drawing.Point(276, 69)
         Me.btnMemberLookup.Margin = New System.Windows.Forms.Padding(4)
         Me.btnMemberLookup.Name = "btnMemberLookup"

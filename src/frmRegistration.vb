@@ -177,18 +177,11 @@ Public Class frmRegistration
     End Sub
 
     ''' <summary>
-    ''' btnMemberLookup carries DialogResult.Cancel from the designer, so clicking it on a modal
-    ''' dialog would close the dialog. The click handler sets bMemberLookupClicked, and that one
-    ''' close is cancelled. Any other close clears the shared frmReg reference so that it does not
-    ''' keep pointing at a disposed form.
+    ''' Clears the shared frmReg reference so that it does not keep pointing at a disposed form.
+    ''' btnMemberLookup carries no DialogResult, so clicking it leaves the dialog open.
     ''' </summary>
     Private Sub frmRegistration_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If bMemberLookupClicked Then
-            e.Cancel = True
-            bMemberLookupClicked = False
-        Else
-            frmReg = Nothing
-        End If
+        frmReg = Nothing
     End Sub
 
     ''' <summary>
@@ -206,7 +199,6 @@ Public Class frmRegistration
     ''' </summary>
     Dim bLockCategoryState As Boolean = False
     Dim bActivated As Boolean = False
-    Dim bMemberLookupClicked As Boolean = False
     ''' <summary>
     ''' Set when member lookup data has been applied and reset on load and on every athlete change.
     ''' </summary>
@@ -454,7 +446,7 @@ Public Class frmRegistration
             myCommand.CommandText = "SELECT * FROM [MW_Settings] WHERE [ListName] = 'Heights'"
             dr = myCommand.ExecuteReader
             Do While dr.Read
-                If Not slCountriesByCode.ContainsKey(Trim(dr.Item("ListKey").ToString)) Then
+                If Not slHeights.ContainsKey(CInt(Val(Trim(dr.Item("ListKey"))))) Then
                     ario = Split(Trim(dr.Item("ListValue").ToString), "|")
                     strHt = mw_FormatHeight(CInt(Val(Trim(dr.Item("ListKey")))))
                     slHeights.Add(CInt(Val(Trim(dr.Item("ListKey")))), Trim(strHt))
@@ -1668,7 +1660,7 @@ Public Class frmRegistration
         Try
 
             myCmd.ExecuteNonQuery()
-            mw_DBLog("ADD REGISTRATION", myCmd.CommandText, txtCPANumber.Text)
+            mw_DBLog("ADD REGISTRATION", myCmd.CommandText, txtAthleteNumber.Text)
 
         Catch ex As Exception
 
@@ -1803,7 +1795,7 @@ Public Class frmRegistration
     Private Sub txtCPANumber_TextChanged(sender As Object, e As EventArgs) Handles txtCPANumber.TextChanged
 
         Dim regPattern As New Regex("[^\d]")
-        txtAthleteNumber.Text = regPattern.Replace(txtAthleteNumber.Text, "")
+        txtCPANumber.Text = regPattern.Replace(txtCPANumber.Text, "")
 
         If Not Trim(txtCPANumber.Text) = "" Then
             txtCPANumber.BackColor = Color.FromKnownColor(KnownColor.Window)
@@ -2033,10 +2025,6 @@ Public Class frmRegistration
         Dim strMemberNumber As String = "", strCountryCode As String = ""
 
         strMemberNumber = Trim(txtCPANumber.Text)
-
-        ' Setting this flag makes FormClosing cancel the close that the button's Cancel result
-        ' would otherwise cause.
-        bMemberLookupClicked = True
 
         strBrowserURL = ""
         strBrowserURL = frmMain.slEventSettings("MemberLookupURL")
