@@ -269,6 +269,8 @@ Partial Public Class frmMain
                         TextPoint = New Point(e.CellBounds.Left, CInt(e.CellBounds.Top + e.CellBounds.Height / 2 - e.Graphics.MeasureString(e.Value.ToString, fntColHdr).Height * 0.8 / 2))
                     End If
                     e.Graphics.DrawString(e.Value.ToString, fntColHdr, b, TextPoint)
+                    ' Mono paints the rows with this same Graphics and keeps its clip, so it is cleared here.
+                    e.Graphics.ResetClip()
                     b = Nothing
                     TextPoint = Nothing
                     ' Marking the event handled stops the grid from drawing its own caption over
