@@ -155,6 +155,12 @@ Public Class frmSettings
         End If
 
 
+        ' Mono rebinds a grid when its window is created and then drops the columns it did not
+        ' generate, so each grid gets its window now, before it is bound.
+        For Each dgv As DataGridView In {gridTestJudges, gridCategoryOrder, gridClassOrder}
+            Call dgv.Handle.ToInt64()
+        Next
+
         'Test Judges
         Dim objTestJudges As SortedList = GetTestJudges(True)
         Dim objTestJudgeVal As DictionaryEntry
@@ -189,7 +195,7 @@ Public Class frmSettings
             .AlternatingRowsDefaultCellStyle.BackColor = colTableAlternatingRow
             .RowHeadersVisible = True
             .ColumnHeadersVisible = False
-            .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders)
+            If .Rows.Count > 0 Then .AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders) ' Mono throws on an empty grid
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
             .BorderStyle = BorderStyle.None
             ' The key stays in the row for edit, remove and save lookups but is never shown.
@@ -586,8 +592,9 @@ Public Class frmSettings
                 FileSetting("IFBBProSwitches", "0")
             End If
             ' Always written outside pro mode, so a date is stored even when the user only
-            ' accepted the fallback shown in Load.
-            FileSetting("ReportsDateOverride", Trim(dtReportsDateOverride.Text))
+            ' accepted the fallback shown in Load. The date comes from Value: on Mono the picker's
+            ' Text reads "" until its tab has been shown.
+            FileSetting("ReportsDateOverride", Format(dtReportsDateOverride.Value, "yyyy-MM-dd"))
         End If
 
 
@@ -1187,6 +1194,8 @@ Public Class frmSettings
             ' cleared directly.
             gridClassOrder.DataSource = Nothing
             gridClassOrder.Rows.Clear()
+            ' Mono drops a grid's columns when it is bound again with AutoGenerateColumns off.
+            gridClassOrder.AutoGenerateColumns = True
             gridClassOrder.DataSource = dtClassData
             ' Heading shows the category in proper case, e.g. "MEN'S PHYSIQUE" becomes "Men's
             ' Physique".

@@ -666,7 +666,8 @@ Public Module modCommon
         End If
 
         Try
-            System.Diagnostics.Process.Start(strURL)
+            ' Mono hands an address to the desktop only through xdg-open.
+            System.Diagnostics.Process.Start("xdg-open", strURL)
         Catch ex As Exception
             ' Do Nothing
         End Try

@@ -366,9 +366,10 @@ Public Class mw_AwardToggle_Element
 
     ''' <summary>
     ''' The combo box is a drop-down list, so its text changes only when the selected item changes,
-    ''' whether by the user or by code.
+    ''' whether by the user or by code. Mono raises no TextChanged for a drop-down list, so a new
+    ''' selection sets the flag too.
     ''' </summary>
-    Private Sub cbPosing_TextChanged(sender As Object, e As EventArgs) Handles cbPosing.TextChanged
+    Private Sub cbPosing_TextChanged(sender As Object, e As EventArgs) Handles cbPosing.TextChanged, cbPosing.SelectedIndexChanged
 
         Me.bPosingChanged = True
 
