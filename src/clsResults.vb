@@ -91,9 +91,9 @@ Public Class clsResults
             ' stays "" and the ranking below runs against rows with an empty ShowSortOrder.
             If drContestants.Length = 1 Then
                 strShowSortOrderTarget = drContestants(0)("ShowSortOrder").ToString
-                strClassNameTarget = drContestants(0)("CALDALIX_Class").ToString
+                strClassNameTarget = drContestants(0)("CPA_Class").ToString
                 strOverallClass = modCommon.GetOverallName(strClassNameTarget)
-                objResult.strAthleteNum = drContestants(0)("CALDALIX_Athlete_Number").ToString
+                objResult.strAthleteNum = drContestants(0)("CPA_Athlete_Number").ToString
                 ' A class such as "Men's Physique - Open" splits into category "Men's Physique"
                 ' and class "Open". A name without a dash leaves both fields empty.
                 Dim arrClasses() As String = Split(Trim(strClassNameTarget), "-")
@@ -290,7 +290,7 @@ Public Class clsResults
                 ' checked for the best overall score in the class.
                 Try
                     'compares across different tracks (i.e. sub-classes/track letters) but within a class
-                    drContestants = dtRegs.Select("[CALDALIX_Class] LIKE '" & MSAccessSafe(strOverallClass, True) & "%' AND [ValroDex_Overall_Score] > 0", "[ValroDex_Overall_Score] ASC")
+                    drContestants = dtRegs.Select("[CPA_Class] LIKE '" & MSAccessSafe(strOverallClass, True) & "%' AND [ValroDex_Overall_Score] > 0", "[ValroDex_Overall_Score] ASC")
                     ' The query takes every track whose class starts with the overall name and has
                     ' a nonzero overall score, sorted ascending. The target is marked overall only
                     ' when it is the first of these rows.
@@ -333,7 +333,7 @@ Public Class clsResults
             ' Filtering by class uses a positional OleDb parameter, so the class name is not
             ' spliced into the SQL.
             If Trim(strClassName) <> "" Then
-                oda = New OleDbDataAdapter("SELECT * FROM [MW_Registrations] WHERE [CALDALIX_Class] = ?", objConn)
+                oda = New OleDbDataAdapter("SELECT * FROM [MW_Registrations] WHERE [CPA_Class] = ?", objConn)
                 oda.SelectCommand.Parameters.AddWithValue("@ClassName", strClassName)
             Else
                 oda = New OleDbDataAdapter("SELECT * FROM [MW_Registrations]", objConn)

@@ -603,6 +603,11 @@ Public Class frmBreakTies
 
     End Sub
 
+    Private Sub frmBreakTies_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        ' Mono still shows the form when Load has closed it on a failure path; close it again.
+        If frmParent.bCancelTieBreaks Then Close()
+    End Sub
+
     ''' <summary>
     ''' Sets the parent's bCancelTieBreaks flag and closes the dialog. Load also calls this directly
     ''' on both failure paths, passing Nothing for the arguments because they are not used.

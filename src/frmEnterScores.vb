@@ -818,6 +818,8 @@ Public Class frmEnterScores
     ''' Also fires each time Load selects a tab in code, not only when the user clicks a tab.
     ''' </summary>
     Private Sub objTabs_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles objTabs.SelectedIndexChanged
+        ' Mono raises this when CreateTab adds the first tab, before that tab has its panel.
+        If Me.objTabs.SelectedTab.Controls.Count = 0 Then Exit Sub
         Me.objTabs.SelectedTab.Controls(objTabs.SelectedTab.Name & "_Panel").Focus()
         ' Returns the newly shown panel to its top, both through AutoScrollPosition and through
         ' the scroll-bar value.

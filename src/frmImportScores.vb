@@ -202,12 +202,12 @@ Public Class frmImportScores
 
                 'Import Table
                 If cnScoresMWE.State = ConnectionState.Open Then
-                    'Adding New Columns
-                    AddStatsColumns(cnScoresMWE)
-
                     'Connect to Current MWE to Add New Columns
                     Dim cnCurrentMWE As System.Data.OleDb.OleDbConnection = Nothing
                     AddStatsColumns(cnCurrentMWE)
+
+                    'Adding New Columns (open file first; AddStatsColumns reads its column list)
+                    AddStatsColumns(cnScoresMWE)
 
                     'Creating MS Access Commands
                     cmdMSAccess = New System.Data.OleDb.OleDbCommand

@@ -77,7 +77,7 @@ Public Class frmJudgesScorecards
     ''' </summary>
     Private dScrollPosition As Double = 0 'keep track of user-scrolling
     ''' <summary>
-    ''' Set by the Auto-Fill and Test buttons, whose designer DialogResult is Cancel, so FormClosing
+    ''' Set by the Auto-Fill and Test buttons, whose handlers end with Close, so FormClosing
     ''' cancels the one close those clicks trigger; it is cleared as soon as it has been used.
     ''' </summary>
     Private bPreventFormClose As Boolean = False
@@ -865,13 +865,14 @@ Public Class frmJudgesScorecards
 
     Private Sub btnAutoFill_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAutoFill.Click
         Try
-            ' Set before filling so that FormClosing cancels the close caused by this button's
-            ' Cancel DialogResult; it is cleared again if the fill throws.
+            ' Set before filling so that FormClosing cancels the Close at the end of this
+            ' handler; it is cleared again if the fill throws.
             bPreventFormClose = True
             objJudgesScores.SetUnplacedAthletes()
         Catch ex As Exception
             bPreventFormClose = False
         End Try
+        Me.Close()
     End Sub
 
     Private Sub btnTestJudgeScores_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTestJudgeScores.Click
@@ -898,6 +899,7 @@ Public Class frmJudgesScorecards
         Catch ex As Exception
             bPreventFormClose = False
         End Try
+        Me.Close()
     End Sub
 
     Private Sub timerTestJudges_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles timerTestJudges.Tick

@@ -58,7 +58,7 @@ Public Class frmJudgesScorecards_11
     ''' </summary>
     Private dScrollPosition As Double = 0
     ''' <summary>
-    ''' Set by the Auto-Fill and Test buttons, whose designer DialogResult of Cancel would otherwise
+    ''' Set by the Auto-Fill and Test buttons, whose handlers end with a Close that would otherwise
     ''' close this dialog; FormClosing consumes it once.
     ''' </summary>
     Private bPreventFormClose As Boolean = False
@@ -120,8 +120,8 @@ Public Class frmJudgesScorecards_11
     Private Sub frmJudgesScorecards_11_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         If bPreventFormClose Then
-            ' Cancelling here keeps the dialog open although the clicked button's Cancel
-            ' DialogResult asked the modal loop to close it.
+            ' Cancelling here keeps the dialog open although the clicked button's handler
+            ' asked to close it.
             e.Cancel = True
             ' Reset at once so the next close, such as Cancel or Submit, goes through.
             bPreventFormClose = False
@@ -1121,7 +1121,7 @@ Public Class frmJudgesScorecards_11
 
     ''' <summary>
     ''' Asks the score card to fill placings for unplaced athletes. The flag stops the button's
-    ''' Cancel DialogResult from closing the dialog.
+    ''' Close at its end from closing the dialog.
     ''' </summary>
     Private Sub btnAutoFill_Click(sender As Object, e As EventArgs) Handles btnAutoFill.Click
 
@@ -1132,10 +1132,11 @@ Public Class frmJudgesScorecards_11
             objJudgesScores.SetUnplacedAthletes()
 
         Catch ex As Exception
-            ' On an exception the flag is cleared, so the close set off by the button goes through
-            ' and the dialog shuts.
+            ' On an exception the flag is cleared, so the close below goes through and the
+            ' dialog shuts.
             bPreventFormClose = False
         End Try
+        Me.Close()
 
     End Sub
 
@@ -1166,6 +1167,7 @@ Public Class frmJudgesScorecards_11
             ' As with Auto-Fill, an exception clears the flag and the dialog closes.
             bPreventFormClose = False
         End Try
+        Me.Close()
 
     End Sub
 

@@ -50,8 +50,8 @@ Public Class frmJudgesScorecards_7
     ''' </summary>
     Private dScrollPosition As Double = 0
     ''' <summary>
-    ''' The auto-fill and test-judge buttons have DialogResult Cancel, so clicking them would close
-    ''' this modal dialog. This flag lets FormClosing cancel exactly one such close.
+    ''' The auto-fill and test-judge handlers end with Close, which would close this modal
+    ''' dialog. This flag lets FormClosing cancel exactly one such close.
     ''' </summary>
     Private bPreventFormClose As Boolean = False
     ''' <summary>
@@ -112,7 +112,7 @@ Public Class frmJudgesScorecards_7
         dScrollPosition = pnContainer.VerticalScroll.Value
     End Sub
     ''' <summary>
-    ''' After an auto-fill or test-judge click, the DialogResult-triggered close is cancelled and
+    ''' After an auto-fill or test-judge click, the close that ends the handler is cancelled and
     ''' the flag cleared, so only that one close is stopped. The test-judge check is then redone so
     ''' the button blinks only while undercover scores are still missing.
     ''' </summary>
@@ -844,8 +844,8 @@ Public Class frmJudgesScorecards_7
     End Function
 
     ''' <summary>
-    ''' The flag is set before the call because this button's DialogResult Cancel would otherwise
-    ''' close the dialog. If SetUnplacedAthletes throws, the flag is cleared and the close proceeds.
+    ''' The flag is set before the call because the Close at the end would otherwise close the
+    ''' dialog. If SetUnplacedAthletes throws, the flag is cleared and the close proceeds.
     ''' </summary>
     Private Sub btnAutoFill_Click(sender As Object, e As EventArgs) Handles btnAutoFill.Click
 
@@ -858,13 +858,13 @@ Public Class frmJudgesScorecards_7
             'Allow form to close per usual
             bPreventFormClose = False
         End Try
+        Me.Close()
 
     End Sub
 
     ''' <summary>
     ''' Opens the undercover-judge scorecard modally with the same class, mode and athlete list. It
-    ''' uses the same one-close guard as auto-fill, because this button also has DialogResult
-    ''' Cancel.
+    ''' uses the same one-close guard as auto-fill, because this handler also ends with Close.
     ''' </summary>
     Private Sub btnTestJudgeScores_Click(sender As Object, e As EventArgs) Handles btnTestJudgeScores.Click
 
@@ -890,6 +890,7 @@ Public Class frmJudgesScorecards_7
             'Allow form to close per usual
             bPreventFormClose = False
         End Try
+        Me.Close()
 
     End Sub
 

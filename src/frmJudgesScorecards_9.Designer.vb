@@ -98,7 +98,6 @@ Partial Class frmJudgesScorecards_9
         'btnAutoFill
         '
         Me.btnAutoFill.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.btnAutoFill.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnAutoFill.Location = New System.Drawing.Point(7, 318)
         Me.btnAutoFill.Name = "btnAutoFill"
         Me.btnAutoFill.Size = New System.Drawing.Size(220, 36)
@@ -109,7 +108,6 @@ Partial Class frmJudgesScorecards_9
         'btnTestJudgeScores
         '
         Me.btnTestJudgeScores.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.btnTestJudgeScores.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnTestJudgeScores.Location = New System.Drawing.Point(233, 318)
         Me.btnTestJudgeScores.Name = "btnTestJudgeScores"
         Me.btnTestJudgeScores.Size = New System.Drawing.Size(155, 36)

@@ -107,7 +107,7 @@ Public Class frmJudgesScorecards_9
         dScrollPosition = pnContainer.VerticalScroll.Value
     End Sub
     ''' <summary>
-    ''' Both helper buttons carry DialogResult.Cancel, so clicking one would also close this modal
+    ''' Both helper buttons' handlers end with Close, so clicking one would also close this modal
     ''' form. Their handlers set bPreventFormClose first, which makes this handler cancel that
     ''' single close.
     ''' </summary>
@@ -904,7 +904,7 @@ Public Class frmJudgesScorecards_9
     End Function
     Private Sub btnAutoFill_Click(sender As System.Object, e As System.EventArgs) Handles btnAutoFill.Click
         Try
-            ' Set first because the button's DialogResult would close the form. If auto-fill
+            ' Set first because the Close below would close the form. If auto-fill
             ' throws, the flag is cleared so the next close is not blocked.
             bPreventFormClose = True
 
@@ -912,6 +912,7 @@ Public Class frmJudgesScorecards_9
         Catch ex As Exception
             bPreventFormClose = False
         End Try
+        Me.Close()
     End Sub
     Private Sub btnTestJudgeScores_Click(sender As System.Object, e As System.EventArgs) Handles btnTestJudgeScores.Click
         Dim frmJudgesScorecardsTest As frmJudgesScorecards_Test
@@ -939,6 +940,7 @@ Public Class frmJudgesScorecards_9
         Catch ex As Exception
             bPreventFormClose = False
         End Try
+        Me.Close()
     End Sub
     ''' <summary>
     ''' The 1000 ms timer toggles between normal and highlighted colours, using Tag to remember the

@@ -83,7 +83,6 @@ Partial Class frmJudgesScorecards_Test
         'btnAutoFill
         '
         Me.btnAutoFill.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.btnAutoFill.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnAutoFill.Location = New System.Drawing.Point(7, 318)
         Me.btnAutoFill.Name = "btnAutoFill"
         Me.btnAutoFill.Size = New System.Drawing.Size(220, 36)

@@ -48,7 +48,7 @@ Public Class frmJudgesScorecards_Test
     ''' </summary>
     Dim dScrollPosition As Double = 0
     ''' <summary>
-    ''' One-shot flag: btnAutoFill has DialogResult Cancel, so clicking it starts a close;
+    ''' One-shot flag: btnAutoFill's handler ends with Close, so clicking it starts a close;
     ''' FormClosing cancels that one close and clears the flag.
     ''' </summary>
     Dim bPreventFormClose As Boolean = False
@@ -228,13 +228,14 @@ Public Class frmJudgesScorecards_Test
 
     Private Sub btnAutoFill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoFill.Click
         Try
-            ' Set before the work so the close started by the button is cancelled; if
+            ' Set before the work so the Close below is cancelled; if
             ' SetUnplacedAthletes throws, the flag is cleared and the form closes.
             bPreventFormClose = True
             objJudgesScores.SetUnplacedAthletes()
         Catch ex As Exception
             bPreventFormClose = False
         End Try
+        Me.Close()
     End Sub
 
 End Class

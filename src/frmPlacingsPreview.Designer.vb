@@ -87,7 +87,6 @@ Partial Class frmPlacingsPreview
         'btnCopy
         '
         Me.btnCopy.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.btnCopy.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnCopy.Location = New System.Drawing.Point(9, 446)
         Me.btnCopy.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.btnCopy.Name = "btnCopy"

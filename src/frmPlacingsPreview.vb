@@ -738,9 +738,9 @@ Public Class frmPlacingsPreview
                     dgRow.Cells("Score").Value = "NS"
                     dgRow.Cells("Placing").Value = "NS"
                 ElseIf bFitnessScoringMode = True Then ' Then recalculate total
-                    ' In fitness mode, the score is compared with CalculateFitnessScore applied to
-                    ' the displayed rounds, and a mismatch is shown in bold.
-                    If CInt(Val(dgRow.Cells("Score").Value)) <> CalculateFitnessScore(Trim(dgRow.Cells("R1").Value), Trim(dgRow.Cells("R2").Value)) Then
+                    ' In fitness mode, the score is compared with R1 plus the displayed R2, which is
+                    ' already doubled, and a mismatch is shown in bold.
+                    If CInt(Val(dgRow.Cells("Score").Value)) <> CInt(Val(dgRow.Cells("R1").Value)) + CInt(Val(dgRow.Cells("R2").Value)) Then
                         dgRow.Cells("Score").Style.Font = New Drawing.Font(gridPlacingsPreview.Font.FontFamily.Name, gridPlacingsPreview.Font.Size, Drawing.FontStyle.Bold)
                     End If
                 End If
@@ -790,7 +790,7 @@ Public Class frmPlacingsPreview
                     Dim dictMaxScores As New SortedList()
                     ' Pass 0 - Get all max tied scores
                     For Each dgRow In gridPlacingsPreview.Rows
-                        If dgRow.Cells("Score").Value <> "NS" And dgRow.Cells("Score").Value <> "DQ" Then
+                        If dgRow.Cells("Score").Value <> "NS" And dgRow.Cells("Score").Value <> "DQ" And dgRow.Cells("Score").Value <> "-" Then
                             If dictTieScores.ContainsKey(dgRow.Cells("Score").Value) = False Then
                                 dictTieScores.Add(dgRow.Cells("Score").Value, dgRow.Cells("Score").Value)
                             Else
@@ -804,7 +804,7 @@ Public Class frmPlacingsPreview
                     Next
                     ' Pass 1 - Mark the max tied scores
                     For Each dgRow In gridPlacingsPreview.Rows
-                        If dgRow.Cells("Score").Value <> "NS" And dgRow.Cells("Score").Value <> "DQ" Then
+                        If dgRow.Cells("Score").Value <> "NS" And dgRow.Cells("Score").Value <> "DQ" And dgRow.Cells("Score").Value <> "-" Then
                             ' Match for marking
                             If dictMaxScores.ContainsKey(dgRow.Cells("Score").Value) = True Then
                                 dgRow.Cells("Score").Value = dgRow.Cells("Score").Value & "*"
@@ -914,8 +914,8 @@ Public Class frmPlacingsPreview
             ByVal e As System.EventArgs) _
             Handles btnCopy.Click
 
-        ' btnCopy carries DialogResult.Cancel, which closes the modal dialog after the click. This
-        ' flag makes FormClosing cancel that one close.
+        ' This handler ends with Close, which would close the modal dialog. This flag makes
+        ' FormClosing cancel that one close.
         bCancelClose = True
         Try
 
@@ -977,6 +977,7 @@ Public Class frmPlacingsPreview
         Catch ex As Exception
             MessageBox.Show("Error copying data:" & vbCrLf & vbCrLf & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
+        Me.Close()
 
     End Sub
 

@@ -511,8 +511,8 @@ Public Class ucScoreCardClass
 
     ''' <summary>
     ''' Gives the grid spreadsheet-style movement. Left and Right move across a row and wrap to the
-    ''' previous or next row through GetPreviousCell and GetNextCell. Up sends Shift+Tab, and Enter
-    ''' or Down sends Tab; because of the column-major tab order, these move up and down one judge's
+    ''' previous or next row through GetPreviousCell and GetNextCell. Up moves as Shift+Tab, and Enter
+    ''' or Down as Tab; because of the column-major tab order, these move up and down one judge's
     ''' column.
     ''' </summary>
     Private Sub txtBox_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)
@@ -551,7 +551,7 @@ Public Class ucScoreCardClass
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strFirstTextBoxName).ToUpper Then
                     ' Shift+Tab follows the tab order backwards, which is the cell above in the
                     ' same judge column, or the bottom of the previous judge's column.
-                    SendKeys.Send("+{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, False, True, True, True)
                 End If
             Case VK_RIGHT
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then
@@ -574,9 +574,9 @@ Public Class ucScoreCardClass
                 End If
             Case VK_RETURN, VK_DOWN
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then
-                    ' Enter is sent as Tab here. txtBox_KeyDown then suppresses the Enter key
+                    ' Enter moves as Tab here. txtBox_KeyDown then suppresses the Enter key
                     ' itself.
-                    SendKeys.Send("{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, True, True, True, True)
                 End If
         End Select
     End Sub

@@ -735,8 +735,7 @@ Public Class ucScoreCardClass_11
             ' Shift+Tab steps back one tab index: the same judge on the row above, or the bottom
             ' of the previous judge's column when at the top of a column.
             Case 38 ' Up
-                ' Faster than windows forms focus and therefore preferred.
-                If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strFirstTextBoxName).ToUpper Then SendKeys.Send("+{TAB}")
+                If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strFirstTextBoxName).ToUpper Then Me.ParentForm.SelectNextControl(sender, False, True, True, True)
             Case 39 ' Right
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then
                     Try
@@ -759,8 +758,7 @@ Public Class ucScoreCardClass_11
             ' Return and Down advance one tab index, which is the same judge on the next row.
             ' KeyDown below suppresses Return so the box does not also process it.
             Case 13, 40 ' Return, Down
-                ' Faster than windows forms focus and therefore preferred.
-                If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then SendKeys.Send("{TAB}")
+                If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then Me.ParentForm.SelectNextControl(sender, True, True, True, True)
         End Select
 
     End Sub

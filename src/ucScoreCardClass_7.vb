@@ -618,7 +618,7 @@ Public Class ucScoreCardClass_7
                 If Not Trim(CType(sender, TextBox).Name).ToUpper = Trim(strFirstTextBoxName).ToUpper Then
                     ' Because of the tab order, Up on a top-row box jumps to the bottom row of the
                     ' previous judge column.
-                    SendKeys.Send("+{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, False, True, True, True)
                 End If
             ' Right on the last row's Judge7 box is ignored because there is no next cell.
             Case 39 'Right arrow...
@@ -648,7 +648,7 @@ Public Class ucScoreCardClass_7
                 If Not Trim(CType(sender, TextBox).Name).ToUpper = Trim(strLastTextBoxName).ToUpper Then
                     ' Tab moves down one row within the same judge column; on the bottom row it
                     ' goes to the top of the next judge column.
-                    SendKeys.Send("{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, True, True, True, True)
                 End If
         End Select
     End Sub

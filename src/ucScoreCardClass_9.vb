@@ -685,8 +685,8 @@ Public Class ucScoreCardClass_9
 
     ''' <summary>
     ''' Arrow navigation. Left and Right move along the row through GetPreviousCell and GetNextCell,
-    ''' wrapping to the neighbouring row. Up, Down and Enter send Shift+Tab or Tab, which walks down
-    ''' the column because of the TabIndex layout. With Ctrl held, Left and Right first copy the
+    ''' wrapping to the neighbouring row. Up, Down and Enter act as Shift+Tab or Tab, which walks
+    ''' down the column because of the TabIndex layout. With Ctrl held, Left and Right first copy the
     ''' current value into the target box, which runs that box's TextChanged.
     ''' </summary>
     Private Sub txtBox_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)
@@ -724,7 +724,7 @@ Public Class ucScoreCardClass_9
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strFirstTextBoxName).ToUpper Then
                     ' Shift+Tab goes to the previous TabIndex: the box above, or the bottom box of
                     ' the previous column when at the top of a column.
-                    SendKeys.Send("+{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, False, True, True, True)
                 End If
             Case Keys.Right
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then
@@ -752,7 +752,7 @@ Public Class ucScoreCardClass_9
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then
                     ' Enter is treated like Down; txtBox_KeyDown then swallows the Enter key
                     ' itself.
-                    SendKeys.Send("{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, True, True, True, True)
                 End If
         End Select
 

@@ -352,7 +352,7 @@ Public Class ucScoreCardClass_Test
 
             Case Keys.Up
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strFirstTextBoxName).ToUpper Then
-                    SendKeys.Send("+{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, False, True, True, True)
                 End If
 
             Case Keys.Right
@@ -376,7 +376,7 @@ Public Class ucScoreCardClass_Test
 
             ' Enter moves down like Down. KeyDown suppresses the key itself, so Enter adds nothing
             ' to the text box.
-            Case Keys.Down, Keys.Enter : If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then SendKeys.Send("{TAB}")
+            Case Keys.Down, Keys.Enter : If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(strLastTextBoxName).ToUpper Then Me.ParentForm.SelectNextControl(sender, True, True, True, True)
         End Select
     End Sub
 

@@ -312,7 +312,7 @@ Public Class ucScoreClass
 
     Private Sub txtBox_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs)
 
-        ' Up and Down arrows become Shift+Tab and Tab, moving through the boxes in tab order,
+        ' Up and Down arrows move as Shift+Tab and Tab do, through the boxes in tab order,
         ' except Up on the form's first box and Down on its last; names are compared ignoring
         ' case.
         Select Case e.KeyCode
@@ -320,13 +320,13 @@ Public Class ucScoreClass
             Case Keys.Up
 
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(CType(Me.Parent.Parent.Parent.Parent.Parent, frmEnterScores).strFirstScoreTextboxName).ToUpper Then
-                    SendKeys.Send("+{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, False, True, True, True)
                 End If
 
             Case Keys.Down
 
                 If Trim(CType(sender, TextBox).Name).ToUpper <> Trim(CType(Me.Parent.Parent.Parent.Parent.Parent, frmEnterScores).strLastScoreTextboxName).ToUpper Then
-                    SendKeys.Send("{TAB}")
+                    Me.ParentForm.SelectNextControl(sender, True, True, True, True)
                 End If
 
         End Select
