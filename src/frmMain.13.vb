@@ -294,9 +294,9 @@ Partial Public Class frmMain
                             strCurrentClass = Trim(rsData("CPA_Class").ToString)
                             slClasses.Add(intCurrentClass, strCurrentClass)
                         End If
-                        ' Athletes with a 999 or 888 score are left out of slAthletes and so never
-                        ' appear in the JSON entries.
-                        If rsData("ValroDex_Score").ToString <> "888" And Not rsData("ValroDex_Score") = "999" Then
+                        ' Athletes with a 999, 888 or Null score are left out of slAthletes, as the
+                        ' entries query below leaves them out, and so never appear in the JSON.
+                        If rsData("ValroDex_Score").ToString <> "888" And rsData("ValroDex_Score").ToString <> "999" And Not IsDBNull(rsData("ValroDex_Score")) Then
                             ' The key is the numeric athlete number, so entries sort numerically
                             ' (7, 12, 101) rather than as text. Rows sharing a number collapse
                             ' into one entry, and Val turns "12A" into 12.

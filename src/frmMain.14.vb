@@ -470,9 +470,9 @@ Partial Public Class frmMain
                             ' four columns.
                             If Not bAwardsList Then
                                 If bIncludeEmail Then
-                                    txtSW.WriteLine("""#"",""First Name"",""Last Name"",""Email Address"",""Country"",""Score"",""Placing"","""",""""""")
+                                    txtSW.WriteLine("""#"",""First Name"",""Last Name"",""Email Address"",""Country"",""Score"",""Placing"","""",""""")
                                 Else
-                                    txtSW.WriteLine("""#"",""First Name"",""Last Name"",""Country"",""Score"",""Placing"","""",""""""")
+                                    txtSW.WriteLine("""#"",""First Name"",""Last Name"",""Country"",""Score"",""Placing"","""",""""")
                                 End If
                             Else
                                 txtSW.WriteLine("""#"",""First Name"",""Last Name"",""Country""")
@@ -656,7 +656,7 @@ Partial Public Class frmMain
                             If MessageBox.Show(IIf(bAwardsList, "Awards List", "Results Data") & " successfully exported to: " & vbCrLf & vbCrLf &
                             "'" & strResultsSpec & "'" & vbCrLf & vbCrLf & "Open file now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                                 Try
-                                    Process.Start(strResultsSpec)
+                                    Process.Start("xdg-open", """" & strResultsSpec.Replace("\", "/") & """")
                                 Catch objException As Exception
                                     MessageBox.Show("Error opening File:" & vbCrLf & vbCrLf &
                                     objException.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Stop)

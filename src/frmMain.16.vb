@@ -176,7 +176,7 @@ Partial Public Class frmMain
         If MessageBox.Show("Class Counts data successfully exported to: " & vbNewLine & vbNewLine & "'" & sFilePath & "'" & vbNewLine & vbNewLine & "Open file now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
             Try
                 ' Opens the CSV in whatever program is associated with the file type.
-                Process.Start(sFilePath)
+                Process.Start("xdg-open", """" & sFilePath.Replace("\", "/") & """")
             Catch ex As Exception
                 MessageBox.Show("Error opening File:" & vbNewLine & vbNewLine & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -256,9 +256,9 @@ Partial Public Class frmMain
                 cmdAth.CommandText = cmdAth.CommandText & "WHERE [ValroDex_Score] <> '999' AND [ValroDex_Score] <> '888' "
             End If
             If slMWRegFields.ContainsKey("ValroDex_Overall_Score") Then
-                ' Appended straight after the score condition, so both score columns must pass for
-                ' a row to be kept.
-                cmdAth.CommandText = cmdAth.CommandText & "AND [ValroDex_Overall_Score] <> '999' AND [ValroDex_Overall_Score] <> '888' "
+                ' Appended after the score condition, if there is one, so both score columns must
+                ' pass for a row to be kept.
+                cmdAth.CommandText = cmdAth.CommandText & IIf(slMWRegFields.ContainsKey("ValroDex_Score"), "AND", "WHERE") & " [ValroDex_Overall_Score] <> '999' AND [ValroDex_Overall_Score] <> '888' "
             End If
         End If
 

@@ -1983,6 +1983,8 @@ Public Module modCommon
                                 End If
                             End If
                         End If
+                        ' The first registration without a final score decides.
+                        If bRet = False Then Exit While
                     End While
                     rs.Close()
                 Catch ex As Exception

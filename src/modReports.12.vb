@@ -300,11 +300,11 @@ Partial Module modReports
                         Try
                             'Try and open the newly rendered PDF
                             If File.Exists(strTargetPDF) Then
-                                ' A ProcessStartInfo holding only the PDF path is opened through
-                                ' the shell, which uses the default PDF viewer. Process.Start can
-                                ' return Nothing when an existing viewer takes the file, which is
-                                ' why the result is checked before Dispose.
-                                psiTempStartInfo = New ProcessStartInfo(strTargetPDF)
+                                ' The PDF path is handed to xdg-open, which opens it in the
+                                ' default PDF viewer. Process.Start can return Nothing when an
+                                ' existing viewer takes the file, which is why the result is
+                                ' checked before Dispose.
+                                psiTempStartInfo = New ProcessStartInfo("xdg-open", """" & strTargetPDF.Replace("\", "/") & """")
                                 psiTempStartInfo.WindowStyle = ProcessWindowStyle.Maximized
                                 pdfProcess = Process.Start(psiTempStartInfo)
                                 If pdfProcess IsNot Nothing Then pdfProcess.Dispose()
@@ -495,7 +495,7 @@ Partial Module modReports
                                 ' The PDF opens through its shell association in a maximized
                                 ' window. A Nothing result from Process.Start is skipped before
                                 ' Dispose.
-                                psiTempStartInfo = New ProcessStartInfo(strTargetPDF)
+                                psiTempStartInfo = New ProcessStartInfo("xdg-open", """" & strTargetPDF.Replace("\", "/") & """")
                                 psiTempStartInfo.WindowStyle = ProcessWindowStyle.Maximized
                                 pdfProcess = Process.Start(psiTempStartInfo)
                                 If pdfProcess IsNot Nothing Then pdfProcess.Dispose()

@@ -2156,9 +2156,8 @@ Partial Module modReports
         End If
 
         'Close the legacy Crossover.csv file if it is still open
-        If swCrossovers IsNot Nothing And frmMain.bIFBBProMode = False Then
-            ' Closing the crossover CSV counts it as created; this happens only outside
-            ' bIFBBProMode.
+        If swCrossovers IsNot Nothing Then
+            ' Closing the crossover CSV counts it as created.
             swCrossovers.Close()
             swCrossovers = Nothing
             iDocCreateCurrent += 1

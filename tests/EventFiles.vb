@@ -55,7 +55,8 @@ Public Module EventFiles
         Exec(cn, sqlSetting, "FileInfo", "FileRev", "25.01.18")
         If Not bEmpty Then
             For Each kv In {({"ContestCode", "SC2026"}), ({"ContestName", "Spring Classic"}), ({"ContestDate", "2026-05-02"}),
-                            ({"OrganizationCode", "NPC"}), ({"ContestCountry", "USA"}), ({"ShowClassOrder", "MEN'S BODYBUILDING" & vbCrLf & "BIKINI"})}
+                            ({"OrganizationCode", "NPC"}), ({"ContestCountry", "USA"}), ({"ContestLocation", "Springfield, IL"}), ({"ContestPromoter", "Pat Promoter"}),
+                            ({"ShowClassOrder", "MEN'S BODYBUILDING" & vbCrLf & "BIKINI"})}
                 Exec(cn, sqlSetting, "Setting", kv(0), kv(1))
             Next
             Dim sqlClass = "INSERT INTO [MW_Classes] ([ClassCode], [ClassGroup], [ClassName], [ClassInfo], [ClassOrder], [ClassAwards], [RecordStatus]) VALUES (?, ?, ?, '', ?, '5', '1')"

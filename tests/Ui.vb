@@ -55,8 +55,10 @@ Public Module Ui
     Public Sub OnNextDialog(ByVal act As Action(Of Form))
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 300}
         AddHandler tm.Tick, Sub()
-                                Dim fmTop = Form.ActiveForm
-                                If fmTop IsNot Nothing AndAlso fmTop.Modal AndAlso fmTop.Tag IsNot "handled" Then
+                                ' The newest modal window that is seen and not yet handled (Mono's ActiveForm can
+                                ' stay on a hidden one).
+                                Dim fmTop = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.Opacity > 0 AndAlso f.Tag IsNot "handled")
+                                If fmTop IsNot Nothing Then
                                     fmTop.Tag = "handled"
                                     tm.Stop()
                                     act(fmTop)
