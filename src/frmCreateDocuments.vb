@@ -813,7 +813,7 @@ Public Class frmCreateDocuments
                             If MessageBox.Show(CStr(iDocsCreated) & " Document" & IIf(iDocsCreated > 1, "s", "") & " created!" & vbNewLine & vbNewLine & "View Output now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                                 Try
                                     ' A failure to open the folder is ignored.
-                                    Process.Start("xdg-open", """" & strOutputFolder.Replace("\", "/") & """")
+                                    Process.Start(DesktopOpenInfo(strOutputFolder))
                                 Catch ex As Exception
 
                                 End Try

@@ -435,7 +435,7 @@ Partial Public Class frmMain
 
     Private Sub BrideliaOnlineToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BrideliaOnlineToolStripMenuItem.Click
         ' Opens the website in the shell's default handler for the URL.
-        System.Diagnostics.Process.Start("xdg-open", "https://www.bridelia.com")
+        System.Diagnostics.Process.Start(DesktopOpenInfo("https://www.bridelia.com"))
     End Sub
 
     ''' <summary>

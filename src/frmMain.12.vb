@@ -330,7 +330,7 @@ Partial Public Class frmMain
                     'Open file
                     Try
                         ' Opens the CSV in whatever program Windows associates with the extension.
-                        System.Diagnostics.Process.Start("xdg-open", """" & strMessage.Replace("\", "/") & """")
+                        System.Diagnostics.Process.Start(DesktopOpenInfo(strMessage))
                     Catch ex As Exception
                         MessageBox.Show("Error opening File:" & vbCrLf & vbCrLf & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
@@ -477,7 +477,7 @@ Partial Public Class frmMain
                                 If MessageBox.Show("Test Judge Top 5 Sheet Created at: " & vbCrLf & vbCrLf & "'" & strMessage & "'" & vbCrLf & vbCrLf & "Open file now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                                     'Open file
                                     Try
-                                        System.Diagnostics.Process.Start("xdg-open", """" & strMessage.Replace("\", "/") & """")
+                                        System.Diagnostics.Process.Start(DesktopOpenInfo(strMessage))
                                     Catch ex As Exception
                                         MessageBox.Show("Error opening File:" & vbCrLf & vbCrLf & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End Try

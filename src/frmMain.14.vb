@@ -656,7 +656,7 @@ Partial Public Class frmMain
                             If MessageBox.Show(IIf(bAwardsList, "Awards List", "Results Data") & " successfully exported to: " & vbCrLf & vbCrLf &
                             "'" & strResultsSpec & "'" & vbCrLf & vbCrLf & "Open file now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                                 Try
-                                    Process.Start("xdg-open", """" & strResultsSpec.Replace("\", "/") & """")
+                                    Process.Start(DesktopOpenInfo(strResultsSpec))
                                 Catch objException As Exception
                                     MessageBox.Show("Error opening File:" & vbCrLf & vbCrLf &
                                     objException.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Stop)

@@ -86,7 +86,7 @@ Partial Public Class frmMain
                         ' Opens the workbook with whatever application Windows associates with
                         ' .xlsx; a failure is reported separately so it is not shown as an export
                         ' error.
-                        Process.Start("xdg-open", """" & strExportLocation.Replace("\", "/") & """")
+                        Process.Start(DesktopOpenInfo(strExportLocation))
 
                     Catch ex As Exception
                         MessageBox.Show("Error Opening Manual Scorecard Template: " & ControlChars.NewLine & ControlChars.NewLine & ex.Message, _
@@ -339,7 +339,7 @@ Partial Public Class frmMain
             Try
                 ' Opens the path returned by GetOutputPath in Explorer; errors, including a blank
                 ' path, are swallowed.
-                Process.Start("xdg-open", """" & strDefaultPath.Replace("\", "/") & """")
+                Process.Start(DesktopOpenInfo(strDefaultPath))
             Catch ex As Exception
 
             End Try
@@ -783,7 +783,7 @@ Partial Public Class frmMain
                     Try
                         ' Opens the CSV in the application associated with .csv; errors are shown
                         ' but the file stays written.
-                        Process.Start("xdg-open", """" & strExport.Replace("\", "/") & """")
+                        Process.Start(DesktopOpenInfo(strExport))
                     Catch ex As Exception
                         MessageBox.Show("Error opening File:" & ControlChars.NewLine & ControlChars.NewLine & _
                                         ex.Message, _

@@ -176,7 +176,7 @@ Partial Public Class frmMain
         If MessageBox.Show("Class Counts data successfully exported to: " & vbNewLine & vbNewLine & "'" & sFilePath & "'" & vbNewLine & vbNewLine & "Open file now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
             Try
                 ' Opens the CSV in whatever program is associated with the file type.
-                Process.Start("xdg-open", """" & sFilePath.Replace("\", "/") & """")
+                Process.Start(DesktopOpenInfo(sFilePath))
             Catch ex As Exception
                 MessageBox.Show("Error opening File:" & vbNewLine & vbNewLine & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

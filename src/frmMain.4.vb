@@ -525,7 +525,7 @@ Partial Public Class frmMain
 
     Private Sub SupportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SupportToolStripMenuItem.Click
         ' Opens the default mail client with a subject that includes the application build string.
-        Process.Start("xdg-open", """mailto:support@vendor.example?subject=Bridelia Statistician Support (Rev. " & GetApplicationBuild() & ")""")
+        Process.Start(DesktopOpenInfo("mailto:support@vendor.example?subject=Bridelia Statistician Support (Rev. " & GetApplicationBuild() & ")"))
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click

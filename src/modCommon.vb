@@ -653,6 +653,15 @@ Public Module modCommon
     End Function
 
     ''' <summary>
+    ''' Start information that hands a file, folder, address or mail link to the desktop, which
+    ''' opens it with its default program. Mono does that only through xdg-open, which takes the
+    ''' path with forward slashes.
+    ''' </summary>
+    Public Function DesktopOpenInfo(ByVal strTarget As String) As ProcessStartInfo
+        Return New ProcessStartInfo("xdg-open", """" & strTarget.Replace("\", "/") & """")
+    End Function
+
+    ''' <summary>
     ''' Opens the help site in the default handler, with an optional anchor added as an extra path
     ''' segment. If the launch fails, the exception is swallowed and nothing is shown.
     ''' </summary>
@@ -666,8 +675,7 @@ Public Module modCommon
         End If
 
         Try
-            ' Mono hands an address to the desktop only through xdg-open.
-            System.Diagnostics.Process.Start("xdg-open", strURL)
+            System.Diagnostics.Process.Start(DesktopOpenInfo(strURL))
         Catch ex As Exception
             ' Do Nothing
         End Try

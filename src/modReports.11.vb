@@ -372,7 +372,7 @@ Partial Module modReports
                             ' appears.
                             If File.Exists(strFileLocationPDF) Then
                                 'Open the PDF file for printing/display
-                                processChromeInfo = New ProcessStartInfo("xdg-open", """" & strFileLocationPDF.Replace("\", "/") & """")
+                                processChromeInfo = DesktopOpenInfo(strFileLocationPDF)
                                 processChromeInfo.WindowStyle = ProcessWindowStyle.Maximized
                                 processChrome = Process.Start(processChromeInfo)
 

@@ -304,7 +304,7 @@ Partial Module modReports
                                 ' default PDF viewer. Process.Start can return Nothing when an
                                 ' existing viewer takes the file, which is why the result is
                                 ' checked before Dispose.
-                                psiTempStartInfo = New ProcessStartInfo("xdg-open", """" & strTargetPDF.Replace("\", "/") & """")
+                                psiTempStartInfo = DesktopOpenInfo(strTargetPDF)
                                 psiTempStartInfo.WindowStyle = ProcessWindowStyle.Maximized
                                 pdfProcess = Process.Start(psiTempStartInfo)
                                 If pdfProcess IsNot Nothing Then pdfProcess.Dispose()
@@ -495,7 +495,7 @@ Partial Module modReports
                                 ' The PDF opens through its shell association in a maximized
                                 ' window. A Nothing result from Process.Start is skipped before
                                 ' Dispose.
-                                psiTempStartInfo = New ProcessStartInfo("xdg-open", """" & strTargetPDF.Replace("\", "/") & """")
+                                psiTempStartInfo = DesktopOpenInfo(strTargetPDF)
                                 psiTempStartInfo.WindowStyle = ProcessWindowStyle.Maximized
                                 pdfProcess = Process.Start(psiTempStartInfo)
                                 If pdfProcess IsNot Nothing Then pdfProcess.Dispose()
