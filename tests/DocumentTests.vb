@@ -63,8 +63,8 @@ Public Class DocumentTests
         Dim fmLast As Form = Nothing
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
-                                Dim fmTop = Form.ActiveForm
-                                If fmTop Is Nothing OrElse fmTop Is fmOver OrElse fmTop Is fmLast OrElse Not fmTop.Modal Then Return
+                                Dim fmTop = Ui.TopDialog(Function(f) True)
+                                If fmTop Is Nothing OrElse fmTop Is fmOver OrElse fmTop Is fmLast Then Return
                                 fmLast = fmTop
                                 Dim fiText = fmTop.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                 seen.Add(If(fiText IsNot Nothing, fiText.GetValue(fmTop), fmTop.Text))

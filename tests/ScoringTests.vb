@@ -103,9 +103,9 @@ Public Class ScoringTests
         Dim sb As New Text.StringBuilder
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
-                                Dim f = Form.ActiveForm
-                                Dim fiText = If(f Is Nothing, Nothing, f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance))
-                                If f Is Nothing OrElse Not f.Modal OrElse f.Tag Is "handled" OrElse (fiText Is Nothing AndAlso TypeOf f IsNot ValroDex.frmNotification) Then Exit Sub
+                                Dim f = Ui.TopDialog(Function(x) x.Tag IsNot "handled" AndAlso (TypeOf x Is ValroDex.frmNotification OrElse x.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing))
+                                If f Is Nothing Then Exit Sub
+                                Dim fiText = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                 f.Tag = "handled"
                                 sb.Append(If(fiText IsNot Nothing, fiText.GetValue(f), f.Controls.Find("lblTitle", True)(0).Text & "|" & f.Controls.Find("lblMessage", True)(0).Text)).Append(" // ")
                                 n -= 1
@@ -142,8 +142,8 @@ Public Class ScoringTests
         Dim fOwner = btn.FindForm(), bMessage = False
         Dim tm As New Timer With {.Interval = 300}
         AddHandler tm.Tick, Sub()
-                                Dim fTop = Form.ActiveForm
-                                If fTop IsNot Nothing AndAlso fTop IsNot fOwner AndAlso fTop.Modal Then
+                                Dim fTop = Ui.TopDialog(Function(f) True)
+                                If fTop IsNot Nothing AndAlso fTop IsNot fOwner Then
                                     bMessage = True
                                     fTop.DialogResult = DialogResult.OK
                                 End If

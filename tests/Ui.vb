@@ -51,13 +51,19 @@ Public Module Ui
         Return target.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
     End Function
 
+    ''' <summary>
+    ''' The newest modal window on screen that accept takes (Mono's ActiveForm can stay on a hidden
+    ''' or closed one).
+    ''' </summary>
+    Public Function TopDialog(ByVal accept As Func(Of Form, Boolean)) As Form
+        Return Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.Opacity > 0 AndAlso accept(f))
+    End Function
+
     ''' <summary>Runs an action on the next modal window that opens (a MessageBox or a dialog).</summary>
     Public Sub OnNextDialog(ByVal act As Action(Of Form))
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 300}
         AddHandler tm.Tick, Sub()
-                                ' The newest modal window that is seen and not yet handled (Mono's ActiveForm can
-                                ' stay on a hidden one).
-                                Dim fmTop = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.Opacity > 0 AndAlso f.Tag IsNot "handled")
+                                Dim fmTop = TopDialog(Function(f) f.Tag IsNot "handled")
                                 If fmTop IsNot Nothing Then
                                     fmTop.Tag = "handled"
                                     tm.Stop()
