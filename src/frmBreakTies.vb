@@ -604,8 +604,10 @@ Public Class frmBreakTies
     End Sub
 
     Private Sub frmBreakTies_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        ' Mono still shows the form when Load has closed it on a failure path; close it again.
-        If frmParent.bCancelTieBreaks Then Close()
+        ' Mono ignores a Close while another modal form is active, as the parent still is during
+        ' Load, and its modal loop sees a close only after a message. So a failure path's close is
+        ' repeated here as a DialogResult, from a message of its own.
+        If frmParent.bCancelTieBreaks Then BeginInvoke(New MethodInvoker(Sub() DialogResult = DialogResult.Cancel))
     End Sub
 
     ''' <summary>

@@ -53,10 +53,12 @@ Public Module Ui
 
     ''' <summary>
     ''' The newest modal window on screen that accept takes (Mono's ActiveForm can stay on a hidden
-    ''' or closed one).
+    ''' or closed one), once Mono has raised its Shown: a dialog is visible and modal from its Load
+    ''' on, and a Load that calls DoEvents lets a timer act there, where the dialog's close is lost.
     ''' </summary>
     Public Function TopDialog(ByVal accept As Func(Of Form, Boolean)) As Form
-        Return Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.Opacity > 0 AndAlso accept(f))
+        Dim fiShown = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.Opacity > 0 AndAlso CBool(fiShown.GetValue(f)) AndAlso accept(f))
     End Function
 
     ''' <summary>Runs an action on the next modal window that opens (a MessageBox or a dialog).</summary>
