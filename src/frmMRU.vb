@@ -215,9 +215,9 @@ Public Class frmMRU
 
     Private Sub btnOpenFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenFolder.Click
         Try
-            ' Passing a folder path to Process.Start opens it in the Windows shell. Any exception,
+            ' Handing a folder path to the desktop opens it in the file manager. Any exception,
             ' such as a folder removed since selection, is ignored.
-            Process.Start(lblFilePath.Text.Replace("&&", "&"))
+            Process.Start(DesktopOpenInfo(lblFilePath.Text.Replace("&&", "&")))
         Catch ex As Exception
 
         End Try

@@ -153,6 +153,20 @@ Partial Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Mono raises no CellClick for the upper left cell, only a MouseClick, so that click is handed
+    ''' on to the grid's CellClick handler as row -1, column -1.
+    ''' </summary>
+    Private Sub grid_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles gridAthletes.MouseClick, gridRegistrations.MouseClick
+        If CType(sender, DataGridView).HitTest(e.X, e.Y).Type = DataGridViewHitTestType.TopLeftHeader Then
+            If sender Is gridAthletes Then
+                gridAthletes_CellClick(sender, New DataGridViewCellEventArgs(-1, -1))
+            Else
+                gridRegistrations_CellClick(sender, New DataGridViewCellEventArgs(-1, -1))
+            End If
+        End If
+    End Sub
+
     Private Sub gridAthletes_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gridAthletes.KeyDown
 
         ' With Ctrl held, the arrow keys step the filter to the neighbouring athlete number.

@@ -382,8 +382,10 @@ Partial Public Class frmMain
     ''' <summary>
     ''' In the registrations grid, a right click behaves as in the classes grid. A left click on one
     ''' of three image columns toggles a flag on that registration: overall, pro or processed.
+    ''' It runs when the button goes down: Mono scrolls the pressed cell of a grid wider than its
+    ''' panel into view, too far, before the button comes up, so no click reached the switch.
     ''' </summary>
-    Private Sub gridRegistrations_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gridRegistrations.CellMouseClick
+    Private Sub gridRegistrations_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gridRegistrations.CellMouseDown
         Select Case e.Button
             Case MouseButtons.Right
                 If e.RowIndex >= 0 Then

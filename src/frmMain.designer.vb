@@ -698,7 +698,9 @@ Partial Class frmMain
         Me.tsTxtFilter.Font = New System.Drawing.Font("Segoe UI", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.tsTxtFilter.Margin = New System.Windows.Forms.Padding(2, 0, 1, 0)
         Me.tsTxtFilter.Name = "tsTxtFilter"
+        Me.tsTxtFilter.Overflow = System.Windows.Forms.ToolStripItemOverflow.Never ' Mono throws when a narrowed toolbar moves the box to its overflow
         Me.tsTxtFilter.Size = New System.Drawing.Size(38, 27)
+        Me.tsTxtFilter.TextBox.MinimumSize = Me.tsTxtFilter.Size ' Mono sizes the box to its text, which starts empty
         Me.tsTxtFilter.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
         'btnPrevFilter

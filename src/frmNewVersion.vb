@@ -16,7 +16,7 @@ Public Class frmNewVersion
     Private Sub btnDownload_Click(sender As Object, e As EventArgs) Handles btnDownload.Click
         Try
             ' A failure to launch the page is swallowed, so the dialog stays open.
-            Process.Start("https://www.vendor.example/download")
+            Process.Start(DesktopOpenInfo("https://www.vendor.example/download"))
             Me.Close()
         Catch ex As Exception
             'do nothing

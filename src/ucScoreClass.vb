@@ -80,6 +80,9 @@ Public Class ucScoreClass
             btnPrintScorecard.Visible = False
             btnPrintOverallGroup.Visible = False
         End If
+        ' Mono moves no hidden control with its anchor, and this button was hidden while the host
+        ' narrowed the block, so it is put back beside the calculator button.
+        btnPrintScorecard.Left = btnScoreCalculator.Left - btnPrintScorecard.Width
 
         ' Rows start 5 pixels below the header row.
         iY = pnCompetitorNum.Location.Y + pnCompetitorNum.Height + 5

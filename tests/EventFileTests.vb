@@ -103,7 +103,17 @@ Public Class EventFileTests
                    Dim fm = EventFiles.OpenInMainWindow(strFile)
                    Try
                        Ui.Raise(fm.pnMenu_Registrations, "OnMouseClick", LeftClick)
-                       fm.tsTxtFilter.Text = "11"
+                       ' Typed as the user does: into the box found where it is drawn, a key at a time.
+                       Dim box = DirectCast(fm.mwToolbar.GetItemAt(fm.tsTxtFilter.Bounds.X + 19, fm.tsTxtFilter.Bounds.Y + 13), ToolStripTextBox).TextBox
+                       Dim type = Sub(strKeys As String)
+                                      For Each c In strKeys
+                                          Ui.CallPrivate(box, "WndProc", Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero))
+                                      Next
+                                  End Sub
+                       type("1")
+                       Assert.Equal(0, fm.gridRegistrations.Rows.Count)
+                       type("x1")
+                       Assert.Equal("11", fm.tsTxtFilter.Text)
                        Assert.Equal(2, fm.gridRegistrations.Rows.Count)
                        fm.btnNextFilter.PerformClick()
                        Assert.Equal("12", fm.tsTxtFilter.Text)
@@ -113,9 +123,15 @@ Public Class EventFileTests
 
                        Ui.Raise(fm.pnMenu_Athletes, "OnMouseClick", LeftClick)
                        Dim grid = fm.gridAthletes
+                       Dim numbers = Function() grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("CPA_Number").Value.ToString()).ToArray()
                        grid.Sort(grid.Columns("Last_Name"), ComponentModel.ListSortDirection.Ascending)
-                       Ui.Raise(grid, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(grid.Columns("CPA_Number").Index, -1, 1, 1, LeftClick))
-                       Assert.Equal({"1003", "1002", "1001"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("CPA_Number").Value.ToString()).ToArray())
+                       For Each strOrder In {"1003 1002 1001", "1001 1002 1003"}
+                           Ui.Raise(grid, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(grid.Columns("CPA_Number").Index, -1, 1, 1, LeftClick))
+                           Assert.Equal(strOrder.Split(" "c), numbers())
+                       Next
+                       ' The upper left cell sorts by last name again.
+                       Ui.Raise(grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+                       Assert.Equal({"1003", "1002", "1001"}, numbers())
                    Finally
                        EventFiles.CloseMainWindow(fm)
                    End Try
@@ -141,19 +157,21 @@ Public Class EventFileTests
     <Fact>
     Public Sub RecentFilesDialogOpensTheChosenFile()
         Dim strFile = EventFiles.NewEventFile()
-        Ui.Run(Sub()
+        Dim opened = Ui.DesktopOpens(1, Sub() Ui.Run(Sub()
                    EventFiles.CloseMainWindow(EventFiles.OpenInMainWindow(strFile))
                    Dim fm = Ui.MainForm()
                    Dim seen As Func(Of String) = Nothing
                    Ui.OnNextDialog(Sub(fmMRU)
                                        Dim grid = DirectCast(fmMRU, ValroDex.frmMRU).gridMRU
                                        Assert.Contains(grid.Rows.Cast(Of DataGridViewRow), Function(r) r.Selected)
+                                       DirectCast(fmMRU, ValroDex.frmMRU).btnOpenFolder.PerformClick()
                                        seen = Ui.CloseNextDialog()
                                        DirectCast(fmMRU, ValroDex.frmMRU).btnOpen.PerformClick()
                                    End Sub)
                    fm.RecentlyOpenedEventFilesToolStripMenuItem.PerformClick()
                    Application.DoEvents()
                    Assert.Contains("Software license data not found", seen())
-               End Sub)
+               End Sub))
+        Assert.Equal({Path.GetDirectoryName(strFile)}, opened)
     End Sub
 End Class

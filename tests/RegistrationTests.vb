@@ -72,9 +72,11 @@ Public Class RegistrationTests
         End Try
     End Function
 
-    ''' <summary>A left or right click on a grid cell, as the mouse gives it.</summary>
+    ''' <summary>A left or right click on a grid cell, as the mouse gives it: the press, then the click.</summary>
     Private Shared Sub ClickCell(ByVal grid As DataGridView, ByVal strColumn As String, ByVal iRow As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
-        Ui.Raise(grid, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(grid.Columns(strColumn).Index, iRow, 5, 5, New MouseEventArgs(button, 1, 5, 5, 0)))
+        Dim e As New DataGridViewCellMouseEventArgs(grid.Columns(strColumn).Index, iRow, 5, 5, New MouseEventArgs(button, 1, 5, 5, 0))
+        Ui.Raise(grid, "OnCellMouseDown", e)
+        Ui.Raise(grid, "OnCellMouseClick", e)
     End Sub
 
     ''' <summary>Selects one row, as a click on it does.</summary>
@@ -257,7 +259,15 @@ Public Class RegistrationTests
                    ClickCell(fm.gridAthletes, "ProcessedImage", RowOf(fm.gridAthletes, "11"))
                    strDone = EventFiles.Scalar(fm.cnEventFile, "SELECT group_concat([Processed]) FROM [MW_Registrations] WHERE [CPA_Athlete_Number] = '11'")
                    fm.pnMenu_Registrations_MouseClick(Nothing, Nothing, True)
-                   ClickCell(fm.gridRegistrations, "ProcessedImage", RowOf(fm.gridRegistrations, "11", "BIK-A"))
+                   ' A wide NOTES column leaves DONE cut at the grid's right edge; the mouse clicks there.
+                   Dim grid = fm.gridRegistrations
+                   grid.Columns("Athlete_Notes").Width += grid.ClientSize.Width - grid.RowHeadersWidth - grid.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + 10
+                   Application.DoEvents()
+                   Dim rc = grid.GetCellDisplayRectangle(grid.Columns("ProcessedImage").Index, RowOf(grid, "11", "BIK-A"), True)
+                   Dim click As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
+                   For Each strOn In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                       Ui.Raise(grid, strOn, click)
+                   Next
                End Sub)
         Assert.Equal("1,1", strDone)
         Assert.Equal(",", Query(strFile, "SELECT group_concat([Processed]) FROM [MW_Registrations] WHERE [CPA_Athlete_Number] = '11'"))

@@ -481,6 +481,7 @@ Public Class ScoringTests
                         Assert.Equal("Enter Overall Scores", f.Text)
                         Dim uc = Block(f, "Bikini Overall")
                         Assert.Equal("2|21,3|25", String.Join(",", uc.slAthletes.Keys.Cast(Of String)))
+                        Assert.True(uc.btnPrintScorecard.Parent.ClientRectangle.Contains(uc.btnPrintScorecard.Bounds))
                         Opening(uc.btnScoreCalculator,
                                 Sub(calc)
                                     Fill(calc, New Dictionary(Of String, Integer()) From {{"3", {1, 1, 1, 2, 2}}, {"8", {2, 2, 2, 1, 1}}})

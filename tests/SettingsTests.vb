@@ -247,31 +247,15 @@ Public Class SettingsTests
     ''' </summary>
     <Fact>
     Public Sub HelpItemsHandTheirAddressToTheDesktop()
-        Dim strDir = Path.Combine(Path.GetTempPath(), "valrodex-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(strDir)
-        Dim strLog = Path.Combine(strDir, "opened.txt")
-        File.WriteAllText(Path.Combine(strDir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$*"" >> '" & strLog & "'" & vbLf)
-        Process.Start("chmod", "+x """ & Path.Combine(strDir, "xdg-open") & """").WaitForExit()
-        Dim strPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", strDir & ":" & strPath)
-        Try
-            Ui.Run(Sub()
-                       Dim fm = Ui.MainForm()
-                       For Each mi In {fm.WhatsNewToolStripMenuItem, fm.DocumentationToolStripMenuItem, fm.SupportToolStripMenuItem, fm.BrideliaOnlineToolStripMenuItem}
-                           mi.PerformClick()
-                       Next
-                   End Sub)
-            Dim swWait = Stopwatch.StartNew()
-            Do While (Not File.Exists(strLog) OrElse File.ReadAllLines(strLog).Length < 4) And swWait.Elapsed.TotalSeconds < 20
-                Threading.Thread.Sleep(100)
-            Loop
-            ' The openers run side by side, so their lines may come in any order.
-            Assert.Equal({"https://www.bridelia.com", "https://www.bridelia.example/stats", "https://www.bridelia.example/stats/section-9",
-                          "mailto:support@vendor.example?subject=Bridelia Statistician Support (Rev. " & ValroDex.modCommon.GetApplicationBuild() & ")"},
-                         File.ReadAllLines(strLog).OrderBy(Function(s) s, StringComparer.Ordinal))
-        Finally
-            Environment.SetEnvironmentVariable("PATH", strPath)
-        End Try
+        Dim opened = Ui.DesktopOpens(4, Sub() Ui.Run(Sub()
+                                                         Dim fm = Ui.MainForm()
+                                                         For Each mi In {fm.WhatsNewToolStripMenuItem, fm.DocumentationToolStripMenuItem, fm.SupportToolStripMenuItem, fm.BrideliaOnlineToolStripMenuItem}
+                                                             mi.PerformClick()
+                                                         Next
+                                                     End Sub))
+        Assert.Equal({"https://www.bridelia.com", "https://www.bridelia.example/stats", "https://www.bridelia.example/stats/section-9",
+                      "mailto:support@vendor.example?subject=Bridelia Statistician Support (Rev. " & ValroDex.modCommon.GetApplicationBuild() & ")"},
+                     opened.OrderBy(Function(s) s, StringComparer.Ordinal))
     End Sub
 
     <Fact>

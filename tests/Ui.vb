@@ -87,6 +87,31 @@ Public Module Ui
         Return Function() strSeen
     End Function
 
+    ''' <summary>
+    ''' Runs act with a stand-in xdg-open first on the PATH, which records what the program hands
+    ''' the desktop; gives those lines once iCount have come (the openers run side by side, so in
+    ''' any order), or after 20 seconds.
+    ''' </summary>
+    Public Function DesktopOpens(ByVal iCount As Integer, ByVal act As Action) As String()
+        Dim strDir = Path.Combine(Path.GetTempPath(), "valrodex-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        Dim strLog = Path.Combine(strDir, "opened.txt")
+        File.WriteAllText(Path.Combine(strDir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$*"" >> '" & strLog & "'" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(strDir, "xdg-open") & """").WaitForExit()
+        Dim strPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", strDir & ":" & strPath)
+        Try
+            act()
+            Dim dtEnd = Now.AddSeconds(20)
+            Do While (Not File.Exists(strLog) OrElse File.ReadAllLines(strLog).Length < iCount) And Now < dtEnd
+                Thread.Sleep(100)
+            Loop
+            Return If(File.Exists(strLog), File.ReadAllLines(strLog), New String() {})
+        Finally
+            Environment.SetEnvironmentVariable("PATH", strPath)
+        End Try
+    End Function
+
     ''' <summary>Raises a control's event as the user's action would (OnMouseClick, OnDragDrop...).</summary>
     Public Sub Raise(ByVal ctl As Control, ByVal strOnEvent As String, ByVal args As EventArgs)
         CallPrivate(ctl, strOnEvent, args)

@@ -12,7 +12,7 @@ Public Class VendorServerTests
 
     <Fact>
     Public Sub CheckInReplyShowsUserMessageAndNewVersionNotice()
-        Ui.Run(Sub()
+        Dim opened = Ui.DesktopOpens(1, Sub() Ui.Run(Sub()
                    ' A window of its own, never shown, so the main window's own launch check-in
                    ' can't take the reply's dialogs.
                    Dim fm As New ValroDex.frmMain
@@ -26,6 +26,7 @@ Public Class VendorServerTests
                                            strMessage = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
                                            Ui.OnNextDialog(Sub(f2)
                                                                strNotice = CType(f2, ValroDex.frmNewVersion).lblContent.Text
+                                                               CType(f2, ValroDex.frmNewVersion).btnDownload.PerformClick()
                                                                f2.Close()
                                                            End Sub)
                                            f.DialogResult = DialogResult.OK
@@ -41,7 +42,8 @@ Public Class VendorServerTests
                    Assert.Contains("Scales open at 8", strMessage)
                    Assert.Contains("99.01.01", strNotice)
                    Assert.Contains("EVENT=LAUNCH", File.ReadAllText(Path.Combine(ServerDir, "checkin.log")))
-               End Sub)
+               End Sub))
+        Assert.Equal({"https://www.vendor.example/download"}, opened)
     End Sub
 
     ''' <summary>Sends an event file with every score entered, answering the data check as a user would.</summary>
