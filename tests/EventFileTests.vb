@@ -130,7 +130,7 @@ Public Class EventFileTests
                            Assert.Equal(strOrder.Split(" "c), numbers())
                        Next
                        ' The upper left cell sorts by last name again.
-                       Ui.Raise(grid, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+                       Ui.Raise(grid, "OnMouseClick", LeftClick)
                        Assert.Equal({"1003", "1002", "1001"}, numbers())
                    Finally
                        EventFiles.CloseMainWindow(fm)
