@@ -208,16 +208,19 @@ Public Class clsResults
                     dtGrouped.Rows.Add(drFinalResult)
                 Next
                 ' Ties on Total are broken by the lower finals score. ToTable rebuilds the rows in
-                ' this order, so row index i below equals rank.
+                ' this order, so the loop below takes them in rank order.
                 dtGrouped.DefaultView.Sort = "Total ASC, Finals ASC"
                 dtGrouped = dtGrouped.DefaultView.ToTable()
 
                 'loop through all athletes in the category/class and assign a placing
                 intPlace = 0
                 ' The counter advances for every row, including NS and DQ rows, so those rows
-                ' still take up a position in the numbering.
+                ' still take up a position in the numbering. Rows without a finals score in the
+                ' finals-weighted classes do not advance it.
                 For i As Integer = 0 To dtGrouped.Rows.Count - 1
-                    intPlace += 1
+                    If Not ((Trim(strClassNameTarget).ToUpper = "MEN'S BODYBUILDING - OPEN" Or Trim(strClassNameTarget).ToUpper.StartsWith("WOMEN'S FITNESS")) AndAlso dtGrouped.Rows(i).Item("Finals") = 0) Then
+                        intPlace += 1
+                    End If
                     If intPlace >= 16 Then
                         dtGrouped.Rows(i).Item("Place") = 16
                     Else
