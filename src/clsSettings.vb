@@ -64,7 +64,8 @@ Public Class clsSettings
             objReader.Close()
 
         Catch ex As Exception
-
+            ' Clear the path so SaveSettings does not overwrite a file that could not be read.
+            strSettingsSpec = ""
         End Try
     End Sub
 
