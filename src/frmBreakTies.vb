@@ -559,7 +559,7 @@ Public Class frmBreakTies
 
                 ' Shows the notification modally over this form with the tie icon and a message
                 ' about why the tie could not be broken.
-                Dim objfrmNotification As New frmNotification
+                Using objfrmNotification As New frmNotification
                 With objfrmNotification
                     .pbIcon.Image = My.Resources.tie
                     .lblTitle.Text = "Tie Found!"
@@ -577,6 +577,7 @@ Public Class frmBreakTies
                     .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
                     .ShowDialog(Me)
                 End With
+                End Using
             End If
         Else
 
@@ -586,7 +587,7 @@ Public Class frmBreakTies
             gridTieDetails.Columns.Clear()
             btnCancel_Click(Nothing, Nothing)
 
-            Dim objfrmNotification As New frmNotification
+            Using objfrmNotification As New frmNotification
             With objfrmNotification
                 .pbIcon.Image = My.Resources.tie
                 .lblTitle.Text = "Tie Found!"
@@ -599,6 +600,7 @@ Public Class frmBreakTies
                 .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
                 .ShowDialog(Me)
             End With
+            End Using
         End If
 
     End Sub
