@@ -478,7 +478,7 @@ Public Class frmClass
                         oleCmd.CommandText = "INSERT INTO [MW_Classes] ([ClassCode], [ClassGroup], [ClassName], [ClassInfo], [ClassOrder], [ClassOrderPro], [ClassAwards], [RecordStatus]) VALUES ('" & MSAccessSafe(strClassCode, True) & "', '" & MSAccessSafe(strClassGroup, True) & "', '" & MSAccessSafe(strClassNameClean, True) & "', '', '" & MSAccessSafe(strClassOrder, True) & "', '" & MSAccessSafe(strProSortOrderQuery, True) & "', '5', '1')"
                         mw_DBLog("ADD CLASS", oleCmd.CommandText, "")
                     Else
-                        oleCmd.CommandText = "UPDATE [MW_Classes] SET [ClassName] = '" & MSAccessSafe(strClassNameClean, True) & "', [ClassOrder] = '" & MSAccessSafe(strClassOrder, True) & "', [ClassOrderPro] = '" & MSAccessSafe(strProSortOrderQuery, True) & "' WHERE [ID] = " & MSAccessSafe(iEditRecordID, True)
+                        oleCmd.CommandText = "UPDATE [MW_Classes] SET [ClassName] = '" & MSAccessSafe(strClassNameClean, True) & "', [ClassOrder] = '" & MSAccessSafe(strClassOrder, True) & "'" & If(frmMain.bIFBBProMode, ", [ClassOrderPro] = '" & MSAccessSafe(strProSortOrderQuery, True) & "'", "") & " WHERE [ID] = " & MSAccessSafe(iEditRecordID, True)
                         mw_DBLog("EDIT CLASS", oleCmd.CommandText, "")
                     End If
                     oleCmd.ExecuteNonQuery()
