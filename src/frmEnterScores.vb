@@ -674,6 +674,7 @@ Public Class frmEnterScores
         strCat = ""
         strCode = ""
         Dim cmE As OleDbCommand
+        Dim tx As OleDbTransaction = Nothing
 
         Me.Cursor = Cursors.WaitCursor
         OleDbCheckConnection()
@@ -720,13 +721,17 @@ Public Class frmEnterScores
                 Dim cmd As New OleDbCommand
                 OleDbCheckConnection()
                 cmd.Connection = frmMain.cnEventFile
+                tx = frmMain.cnEventFile.BeginTransaction()
+                cmd.Transaction = tx
                 For Each de As DictionaryEntry In slQueries
                     cmd.CommandText = de.Value
-                    ' The statements run one at a time; if one fails, the earlier updates stay
-                    ' written, the Catch below hides the error without a message, and bChangesMade
-                    ' stays True.
+                    ' The statements run one at a time in one transaction; if one fails, the
+                    ' Catch below rolls back the earlier updates, shows the error, and
+                    ' bChangesMade stays True.
                     cmd.ExecuteNonQuery()
                 Next
+                tx.Commit()
+                tx = Nothing
 
                 If bOverallMode Or bProFinalMode Then
                     ' A log entry is written only when at least one statement ran.
@@ -754,8 +759,15 @@ Public Class frmEnterScores
                 End If
             End If
         Catch ex As Exception
+            If tx IsNot Nothing Then
+                Try
+                    tx.Rollback()
+                Catch exRollback As Exception
+                End Try
+            End If
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()
+            MessageBox.Show("Scores were not saved: " & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Me.Cursor = Cursors.Default
         System.Windows.Forms.Application.DoEvents()
@@ -766,11 +778,11 @@ Public Class frmEnterScores
     Private Sub btnDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         If bChangesMade Then
             If MessageBox.Show("Save changes before closing?", "Changes Made", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                ' Saves first, then closes; the form closes even if the save failed, because
-                ' btnSave_Click catches its own errors.
+                ' Saves first, then closes; the form stays open if the save failed, because
+                ' bChangesMade is then still True.
                 btnSave_Click(Nothing, Nothing)
                 System.Windows.Forms.Application.DoEvents()
-                Me.Close()
+                If Not bChangesMade Then Me.Close()
             Else
                 System.Windows.Forms.Application.DoEvents()
                 Me.Close()

@@ -11,6 +11,7 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbCommand
         Public Property Connection As OleDbConnection
         Public Property CommandText As String
+        Public Property Transaction As OleDbTransaction
         Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         ''' <summary>
@@ -28,6 +29,7 @@ Namespace Global.System.Data.OleDb
             End If
             Dim cmdSqlite As SqliteCommand = Connection.Sqlite.CreateCommand()
             cmdSqlite.CommandText = strSql
+            If Transaction IsNot Nothing Then cmdSqlite.Transaction = Transaction.Sqlite
             For Each objValue As Object In Parameters
                 cmdSqlite.Parameters.Add(New SqliteParameter With {.Value = objValue})
             Next

@@ -49,6 +49,10 @@ Namespace Global.System.Data.OleDb
             End Try
         End Sub
 
+        Public Function BeginTransaction() As OleDbTransaction
+            Return New OleDbTransaction(Sqlite.BeginTransaction())
+        End Function
+
         Public Sub Close()
             For Each rdr As OleDbDataReader In Readers.ToArray()
                 rdr.Close()
@@ -67,6 +71,26 @@ Namespace Global.System.Data.OleDb
         Public Function GetSchema(ByVal collectionName As String, ByVal restrictionValues As String()) As DataTable
             Return Sqlite.GetSchema(collectionName, restrictionValues)
         End Function
+    End Class
+
+    ''' <summary>
+    ''' A transaction on the SQLite connection: the commands given it run inside it until Commit or
+    ''' Rollback.
+    ''' </summary>
+    Public Class OleDbTransaction
+        Friend ReadOnly Sqlite As SqliteTransaction
+
+        Friend Sub New(ByVal tx As SqliteTransaction)
+            Sqlite = tx
+        End Sub
+
+        Public Sub Commit()
+            Sqlite.Commit()
+        End Sub
+
+        Public Sub Rollback()
+            Sqlite.Rollback()
+        End Sub
     End Class
 
 End Namespace
