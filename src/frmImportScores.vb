@@ -92,6 +92,7 @@ Public Class frmImportScores
                     ' connection in any other state gets the generic error message instead.
                     If Not cnScoresMWE Is Nothing Then
                         If cnScoresMWE.State = ConnectionState.Open Then
+                            Try
                             'Check contest code to match the contest code of the event already opened...
                             cmdSettings = New System.Data.OleDb.OleDbCommand
                             cmdSettings.Connection = cnScoresMWE
@@ -126,8 +127,12 @@ Public Class frmImportScores
                                 & "Scores must be imported from an event file that matches the currently open event.", "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
 
+                            Catch ex As Exception
+                                MessageBox.Show("Error Loading File: " & vbCrLf & vbCrLf & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Finally
                             'Close Bridelia Event File
                             cnScoresMWE.Close()
+                            End Try
                         Else
                             ' Reached when OleDbConnect returned a connection object that is not
                             ' open.
@@ -151,12 +156,12 @@ Public Class frmImportScores
             mw_DBLog("FILE", "IMPORT SCORES", "")
 
             'Variables
-            Dim drRegistrations As System.Data.OleDb.OleDbDataReader
+            Dim drRegistrations As System.Data.OleDb.OleDbDataReader = Nothing
             Dim cmdMSAccess As System.Data.OleDb.OleDbCommand
             Dim cmdUpdates As System.Data.OleDb.OleDbCommand
             ' Local connection to the source file, separate from the field used by the browse
             ' handler.
-            Dim cnScoresMWE As System.Data.OleDb.OleDbConnection
+            Dim cnScoresMWE As System.Data.OleDb.OleDbConnection = Nothing
             ' These five key values of the source row are matched against the open file's row in
             ' the UPDATE's WHERE clause.
             Dim strRecordID As String = ""
@@ -473,6 +478,9 @@ Public Class frmImportScores
                 ' The message reports the failure, but any rows already updated stay changed, and
                 ' the buttons keep their pre-import state, so Import can be pressed again.
                 MessageBox.Show("Error Importing Scores: " & vbCrLf & vbCrLf & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If Not drRegistrations Is Nothing Then drRegistrations.Close()
+                If Not cnScoresMWE Is Nothing Then cnScoresMWE.Close()
             End Try
             ' Pending window messages are handled before the cursor is reset, so the display
             ' catches up after the long loop.
