@@ -428,6 +428,7 @@ Public Class frmJudgesScorecards
                                 .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                                 .ShowDialog(Me)
                             End With
+                            Exit For
                         ElseIf Val(strJudgeValue) = 16 Then
                             ' 16 is stored once so the contiguity check below can find it.
                             If htJudgeScoresChecker.ContainsKey(strJudgeValue) = False Then htJudgeScoresChecker.Add(strJudgeValue, strJudgeValue)
@@ -461,6 +462,7 @@ Public Class frmJudgesScorecards
                                     .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                                     .ShowDialog(Me)
                                 End With
+                                Exit For
                             End If
                         Next
                     End If
