@@ -400,6 +400,7 @@ Public Class frmJudgesScorecards_7
                 .StartPosition = FormStartPosition.CenterParent
                 .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
                 .ShowDialog(Me)
+                .Dispose()
             End With
         End If
 
@@ -424,6 +425,7 @@ Public Class frmJudgesScorecards_7
                                 .StartPosition = FormStartPosition.CenterParent
                                 .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
                                 .ShowDialog(Me)
+                                .Dispose()
                             End With
 
                         ElseIf Val(strBuffer) = 16 Then
@@ -449,6 +451,7 @@ Public Class frmJudgesScorecards_7
                                         .StartPosition = FormStartPosition.CenterParent
                                         .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
                                         .ShowDialog(Me)
+                                        .Dispose()
                                     End With
 
                                 End If
@@ -589,6 +592,7 @@ Public Class frmJudgesScorecards_7
                     .StartPosition = FormStartPosition.CenterParent
                     .FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
                     .ShowDialog(Me)
+                    .Dispose()
                 End With
             End If
 
