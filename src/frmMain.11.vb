@@ -33,6 +33,7 @@ Partial Public Class frmMain
                         bCanEdit = True
                     End If
                 End With
+                f.Dispose()
 
             Else
                 bCanEdit = True
@@ -111,6 +112,7 @@ Partial Public Class frmMain
                             Cursor.Current = Cursors.Default
 
                         End With
+                        f.Dispose()
                     End If
 
                 Case "CLASSES"
@@ -145,6 +147,7 @@ Partial Public Class frmMain
                             .ShowDialog(Me)
 
                         End With
+                        f.Dispose()
                     End If
 
                 Case "REGISTRATIONS"
@@ -196,6 +199,7 @@ Partial Public Class frmMain
                             Cursor.Current = Cursors.Default
 
                         End With
+                        f.Dispose()
                     End If
 
             End Select
@@ -244,6 +248,7 @@ Partial Public Class frmMain
                     bCanDelete = True
                 End If
             End With
+            f.Dispose()
 
         End If
 
@@ -399,6 +404,7 @@ Partial Public Class frmMain
                     End If
 
             End Select
+            If cmThis IsNot Nothing Then cmThis.Dispose()
 
 
         End If
@@ -428,6 +434,7 @@ Partial Public Class frmMain
             .ShowDialog(Me)
 
         End With
+        f.Dispose()
 
 
 
