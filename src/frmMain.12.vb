@@ -60,7 +60,9 @@ Partial Public Class frmMain
             If bExportOkay = True Then
                 ' Encoding.UTF8 writes a byte-order mark. Spreadsheet programs can then read the
                 ' fraction characters substituted into choice labels.
+                Dim objReader As OleDbDataReader = Nothing
                 Dim swr As New StreamWriter(strMessage, False, System.Text.Encoding.UTF8)
+                Try
 
                 Dim strEmail As String = ""
                 Dim strCPANumber As String = ""
@@ -85,8 +87,6 @@ Partial Public Class frmMain
                 Dim colTables As New SortedList
 
                 Dim objCommand As New OleDbCommand
-
-                Dim objReader As OleDbDataReader
 
                 Dim strArray() As String
                 Dim strLineArray() As String
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                                                     For Each strChoice In strChoices
                                                         strOption = Split(Trim(strChoice), "|")
 
-                                                        If slChoices.ContainsKey(Trim(strOption(0))) = False Then
+                                                        If strOption.Length >= 2 AndAlso slChoices.ContainsKey(Trim(strOption(0))) = False Then
                                                             slChoices.Add(Trim(strOption(0)), Trim(strOption(1)).Replace("&#189;", "½").Replace("&#188;", "¼").Replace("&#190;", "¾"))
                                                         End If
                                                     Next
@@ -286,11 +286,11 @@ Partial Public Class frmMain
                             strArray = Split(objReader("Custom_Fields").ToString, vbCrLf)
 
                             For Each strFieldLine As String In strArray
-                                strLineArray = Split(Trim(strFieldLine), "=")
+                                strLineArray = Split(Trim(strFieldLine), "=", 2)
 
                                 ' Only the first occurrence of a key in a registration's stored
                                 ' text is kept.
-                                If colVals.ContainsKey(Trim(strLineArray(0))) = False Then
+                                If strLineArray.Length >= 2 AndAlso colVals.ContainsKey(Trim(strLineArray(0))) = False Then
                                     If colCustomFieldChoice.ContainsKey(Trim(strLineArray(0))) = True Then
                                         ' A COMBO code is replaced by its display text. A code
                                         ' missing from the choice list yields Nothing, which Trim
@@ -325,6 +325,10 @@ Partial Public Class frmMain
                 ' offered for opening.
                 objReader.Close()
                 swr.Close()
+                Finally
+                    If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+                    swr.Close()
+                End Try
 
                 If MessageBox.Show("Registration data successfully exported to: " & vbCrLf & vbCrLf & "'" & strMessage & "'" & vbCrLf & vbCrLf & "Open file now?", "Bridelia Statistician", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
                     'Open file

@@ -31,6 +31,12 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
+        Public ReadOnly Property IsClosed As Boolean
+            Get
+                Return rdrSqlite.IsClosed
+            End Get
+        End Property
+
         Public Function Read() As Boolean
             Return rdrSqlite.Read()
         End Function
