@@ -611,6 +611,7 @@ Partial Public Class frmMain
                                 dMaleClassicOpenJudgeEvaluationTotal = (100 - (dMaleClassicOpenJudgeEvaluationTotal * 100))
 
                                 If Double.IsNaN(dMaleClassicOpenJudgeEvaluationTotal) Then dMaleClassicOpenJudgeEvaluationTotal = 100
+                                If dMaleClassicOpenJudgeEvaluationTotal < 0 Then dMaleClassicOpenJudgeEvaluationTotal = 0
                                 If sMaleClassicOpenJudgeEvaluationTotals.ContainsKey(sid_Judge.Key) Then
                                     sMaleClassicOpenJudgeEvaluationTotals.Item(sid_Judge.Key) = Val(sMaleClassicOpenJudgeEvaluationTotals.Item(sid_Judge.Key)) + dMaleClassicOpenJudgeEvaluationTotal
                                 Else
