@@ -40,8 +40,10 @@ Partial Public Class frmMain
                 blnRet = True
             End If
         Catch ex As Exception
+            If rkSoftware IsNot Nothing Then rkSoftware.Close()
             rkSoftware = Nothing
         End Try
+        If rkSoftware IsNot Nothing Then rkSoftware.Close()
 
         Return blnRet
 
@@ -551,7 +553,7 @@ Partial Public Class frmMain
 
         rsAthleteNum = cmdGetAthleteNum.ExecuteReader()
         While rsAthleteNum.Read()
-            iNewValue = rsAthleteNum("CPA_Athlete_Number").ToString
+            iNewValue = CInt(Val(rsAthleteNum("CPA_Athlete_Number").ToString))
         End While
         rsAthleteNum.Close()
         cmdGetAthleteNum = Nothing
@@ -592,7 +594,7 @@ Partial Public Class frmMain
 
         rsAthleteNum = cmdGetAthleteNum.ExecuteReader()
         While rsAthleteNum.Read()
-            iNewValue = rsAthleteNum("CPA_Athlete_Number").ToString
+            iNewValue = CInt(Val(rsAthleteNum("CPA_Athlete_Number").ToString))
         End While
         rsAthleteNum.Close()
         cmdGetAthleteNum = Nothing
