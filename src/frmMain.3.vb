@@ -28,10 +28,15 @@ Partial Public Class frmMain
 
         strMessage = MW_MSGPFX & strMessage
         cd.dwData = 0
-        cd.lpData = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(strMessage)
-        ' The byte count comes from the string's character count, so the receiver copies exactly
-        ' that many bytes and needs no terminator.
-        cd.cbData = strMessage.Length
+        Dim ptrData As IntPtr = System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(strMessage)
+        cd.lpData = ptrData
+        ' The byte count is the length of the ANSI buffer up to its terminator, so the receiver
+        ' copies exactly that many bytes and needs no terminator.
+        Dim iByteCount As Integer = 0
+        Do While System.Runtime.InteropServices.Marshal.ReadByte(ptrData, iByteCount) <> 0
+            iByteCount += 1
+        Loop
+        cd.cbData = iByteCount
 
         Dim objProcessCurrUse As System.Diagnostics.Process
         objProcessCurrUse = System.Diagnostics.Process.GetCurrentProcess
@@ -46,6 +51,8 @@ Partial Public Class frmMain
                 SendMessage(objProcess.MainWindowHandle, WM_COPYDATA, 0, cd)
             End If
         Next
+
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrData)
 
     End Sub
 
@@ -563,25 +570,25 @@ Partial Public Class frmMain
                 If bEventFileLoaded = True Then
                     g.Clear(colMenuBackgroundActive)
                     If bIsHover Then
-                        g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), New SolidBrush(colMenuTextActive_Hover), New Point(X, Y))
+                        drawMenuString(g, strMenuText, colMenuTextActive_Hover, New Point(X, Y))
                     Else
-                        g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), New SolidBrush(colMenuTextActive), New Point(X, Y))
+                        drawMenuString(g, strMenuText, colMenuTextActive, New Point(X, Y))
                     End If
                 Else
                     g.Clear(colSidebarBackground)
-                    g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), New SolidBrush(colMenuTextInactive), New Point(X, Y))
+                    drawMenuString(g, strMenuText, colMenuTextInactive, New Point(X, Y))
                 End If
             Else
                 If bEventFileLoaded = True Then
                     g.Clear(colMenuBackgroundInactive)
                     If bIsHover = True Then
-                        g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), New SolidBrush(colMenuTextInactive_Hover), New Point(X, Y))
+                        drawMenuString(g, strMenuText, colMenuTextInactive_Hover, New Point(X, Y))
                     Else
-                        g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), New SolidBrush(colMenuTextInactive), New Point(X, Y))
+                        drawMenuString(g, strMenuText, colMenuTextInactive, New Point(X, Y))
                     End If
                 Else
                     g.Clear(colSidebarBackground)
-                    g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), New SolidBrush(colMenuTextInactive), New Point(X, Y))
+                    drawMenuString(g, strMenuText, colMenuTextInactive, New Point(X, Y))
                 End If
             End If
 
@@ -609,10 +616,18 @@ Partial Public Class frmMain
             g.Clear(colSidebarBackground)
         End If
 
+        g.Dispose()
+
         ' DoEvents pumps pending window messages before layout resumes.
         Application.DoEvents()
         spMainSplit.ResumeLayout()
 
+    End Sub
+
+    Private Sub drawMenuString(g As Graphics, strMenuText As String, colText As Color, ptText As Point)
+        Using objBrush As New SolidBrush(colText)
+            g.DrawString(strMenuText, LoadMenuFont(FontStyle.Regular), objBrush, ptText)
+        End Using
     End Sub
 
 #End Region
