@@ -119,6 +119,7 @@ Partial Public Class frmMain
                 yAdjTop = y + e.Graphics.MeasureString(strTitle, objHomeFont).Height
                 brBrush = New SolidBrush(colSidebarBackground)
                 e.Graphics.DrawString(strTitle, objHomeFont, brBrush, center1)
+                brBrush.Dispose()
 
                 Dim dtDate As Date
                 Dim strDate As String
@@ -139,6 +140,7 @@ Partial Public Class frmMain
                     yAdjBottom = y
                     brBrush = New SolidBrush(colSidebarBackground)
                     e.Graphics.DrawString(strDate, objHomeFont, brBrush, center1)
+                    brBrush.Dispose()
 
                 Catch ex As Exception
                     'Unable to parse contest date (or other fault that prevents display of date)
@@ -239,6 +241,8 @@ Partial Public Class frmMain
             End If
 
             'Cleanup objects
+            If brBrush IsNot Nothing Then brBrush.Dispose()
+            If penOutline IsNot Nothing Then penOutline.Dispose()
             brBrush = Nothing
             penOutline = Nothing
             center1 = Nothing
@@ -298,10 +302,12 @@ Partial Public Class frmMain
             brBrush = New SolidBrush(colMenuTextActive_Hover)
             center = New Point(x, y)
             e.Graphics.DrawString(strText, objFont, brBrush, center)
+            brBrush.Dispose()
             x = 37.5 - (e.Graphics.MeasureString(iAthleteCount, objFont).Width / 2)
             brBrush = New SolidBrush(colMenuBackgroundActive)
             center = New Point(x, y)
             e.Graphics.DrawString(iAthleteCount, objFont, brBrush, center)
+            brBrush.Dispose()
 
             x = 80
             y = y + e.Graphics.MeasureString(strText, objFont).Height - 5
@@ -309,12 +315,14 @@ Partial Public Class frmMain
             brBrush = New SolidBrush(colMenuTextActive_Hover)
             center = New Point(x, y)
             e.Graphics.DrawString(strText, objFont, brBrush, center)
+            brBrush.Dispose()
             x = 37.5 - (e.Graphics.MeasureString(iRegistrationsCount, objFont).Width / 2)
             brBrush = New SolidBrush(colMenuBackgroundActive)
             center = New Point(x, y)
             e.Graphics.DrawString(iRegistrationsCount, objFont, brBrush, center)
 
             'Cleanup objects
+            brBrush.Dispose()
             brBrush = Nothing
             center = Nothing
         End If
