@@ -342,6 +342,7 @@ Partial Public Class frmMain
                     End Using
                     bLargeContestPoster = True
                 Catch ex As Exception
+                    If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
                     imgContestPoster = Nothing
                 End Try
 
@@ -362,6 +363,7 @@ Partial Public Class frmMain
                     End Using
                     bLargeContestPoster = False
                 Catch ex As Exception
+                    If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
                     imgContestPoster = Nothing
                 End Try
             End If
