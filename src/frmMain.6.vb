@@ -127,6 +127,7 @@ Partial Public Class frmMain
                 ' status.
                 cm.CommandText = "SELECT * FROM [MW_Registrations] ORDER BY [Last_Name] ASC, [First_Name] ASC"
                 dtr = cm.ExecuteReader
+                Try
                 Do While dtr.Read
 
                     If IsDBNull(dtr("RecordStatus")) = False Then
@@ -141,9 +142,9 @@ Partial Public Class frmMain
 
                     ' The key is trimmed and uppercased, so registrations whose email or names
                     ' differ only in case or surrounding spaces merge into one athlete.
-                    If slAthletes.ContainsKey(Trim(CStr(dtr("Email_Address"))).ToUpper & strDelim & Trim(CStr(dtr("Last_Name"))).ToUpper & strDelim & Trim(CStr(dtr("First_Name"))).ToUpper) = False Then
+                    If slAthletes.ContainsKey(Trim(dtr("Email_Address").ToString).ToUpper & strDelim & Trim(dtr("Last_Name").ToString).ToUpper & strDelim & Trim(dtr("First_Name").ToString).ToUpper) = False Then
 
-                        slAthletes.Add(Trim(CStr(dtr("Email_Address"))).ToUpper & strDelim & Trim(CStr(dtr("Last_Name"))).ToUpper & strDelim & Trim(CStr(dtr("First_Name"))).ToUpper, strAthleteStatus)
+                        slAthletes.Add(Trim(dtr("Email_Address").ToString).ToUpper & strDelim & Trim(dtr("Last_Name").ToString).ToUpper & strDelim & Trim(dtr("First_Name").ToString).ToUpper, strAthleteStatus)
 
                         dr = dtAthletes.NewRow()
                         dr.Item("CPA_Number") = dtr("CPA_Number")
@@ -205,16 +206,18 @@ Partial Public Class frmMain
                         ' registration downgrades the person for good. For example, statuses 1, 0,
                         ' 1 end as "0", and the athlete's RecordStatus stays blank.
                         If strAthleteStatus = "0" Then
-                            slAthletes.Item(Trim(CStr(dtr("Email_Address"))).ToUpper & strDelim & Trim(CStr(dtr("Last_Name"))).ToUpper & strDelim & Trim(CStr(dtr("First_Name"))).ToUpper) = "0"
+                            slAthletes.Item(Trim(dtr("Email_Address").ToString).ToUpper & strDelim & Trim(dtr("Last_Name").ToString).ToUpper & strDelim & Trim(dtr("First_Name").ToString).ToUpper) = "0"
                         End If
 
                     End If
 
                 Loop
+                Finally
                 dtr.Close()
+                End Try
 
                 For Each drAthlete As DataRow In dtAthletes.Rows
-                    If slAthletes(Trim(CStr(drAthlete("Email_Address"))).ToUpper & strDelim & Trim(CStr(drAthlete("Last_Name"))).ToUpper & strDelim & Trim(CStr(drAthlete("First_Name"))).ToUpper) = "1" Then
+                    If slAthletes(Trim(drAthlete("Email_Address").ToString).ToUpper & strDelim & Trim(drAthlete("Last_Name").ToString).ToUpper & strDelim & Trim(drAthlete("First_Name").ToString).ToUpper) = "1" Then
                         drAthlete.Item("RecordStatus") = "1"
                     End If
                 Next
