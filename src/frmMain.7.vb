@@ -39,7 +39,9 @@ Partial Public Class frmMain
             .SelectionForeColor = Color.Black
         End With
         With Me.gridAthletes
-            .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+            If .Font.SizeInPoints <> 10 OrElse .Font.Style <> FontStyle.Regular OrElse .Font.FontFamily.Name <> SystemFonts.MessageBoxFont.FontFamily.Name Then
+                .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+            End If
             ' Affects rows created from the template afterwards; existing rows keep their height.
             .RowTemplate.Height = CInt(.Font.Height * 1.5)
             'Highlight modified rows & reset style for other rows
@@ -81,7 +83,7 @@ Partial Public Class frmMain
                             ' has a blank HeightLocked is shown bold through the new-row style.
                             If Trim(oRow.Cells("HeightVal").Value) = "" Then
                                 oRow.DefaultCellStyle = oStandardRowStyle_ExpiredCPA
-                            ElseIf Trim(oRow.Cells("HeightLocked").Value) = "" Then
+                            ElseIf Trim(Convert.ToString(oRow.Cells("HeightLocked").Value)) = "" Then
                                 oRow.DefaultCellStyle = oStandardRowStyle_New
                             End If
                         Else
@@ -107,17 +109,17 @@ Partial Public Class frmMain
 
                 ' Records the widest text per column. HeightDisplay is only measured in pro mode,
                 ' matching when that column is visible.
-                GetMaxStringWidth(slColWidth, "CPA_Athlete_Number", .Font, CStr(oRow.Cells("CPA_Athlete_Number").Value))
-                GetMaxStringWidth(slColWidth, "Last_Name", .Font, CStr(oRow.Cells("Last_Name").Value))
-                GetMaxStringWidth(slColWidth, "First_Name", .Font, CStr(oRow.Cells("First_Name").Value))
-                GetMaxStringWidth(slColWidth, "DOB", .Font, CStr(oRow.Cells("DOB").Value))
+                GetMaxStringWidth(slColWidth, "CPA_Athlete_Number", .Font, Convert.ToString(oRow.Cells("CPA_Athlete_Number").Value))
+                GetMaxStringWidth(slColWidth, "Last_Name", .Font, Convert.ToString(oRow.Cells("Last_Name").Value))
+                GetMaxStringWidth(slColWidth, "First_Name", .Font, Convert.ToString(oRow.Cells("First_Name").Value))
+                GetMaxStringWidth(slColWidth, "DOB", .Font, Convert.ToString(oRow.Cells("DOB").Value))
                 If bIFBBProMode Then
-                    GetMaxStringWidth(slColWidth, "HeightDisplay", .Font, CStr(oRow.Cells("HeightDisplay").Value))
+                    GetMaxStringWidth(slColWidth, "HeightDisplay", .Font, Convert.ToString(oRow.Cells("HeightDisplay").Value))
                 End If
-                GetMaxStringWidth(slColWidth, "CPA_Number", .Font, CStr(oRow.Cells("CPA_Number").Value))
-                GetMaxStringWidth(slColWidth, "Phone_Number", .Font, CStr(oRow.Cells("Phone_Number").Value))
-                GetMaxStringWidth(slColWidth, "Address_Country", .Font, CStr(oRow.Cells("Address_Country").Value))
-                GetMaxStringWidth(slColWidth, "Athlete_Notes", .Font, CStr(oRow.Cells("Athlete_Notes").Value))
+                GetMaxStringWidth(slColWidth, "CPA_Number", .Font, Convert.ToString(oRow.Cells("CPA_Number").Value))
+                GetMaxStringWidth(slColWidth, "Phone_Number", .Font, Convert.ToString(oRow.Cells("Phone_Number").Value))
+                GetMaxStringWidth(slColWidth, "Address_Country", .Font, Convert.ToString(oRow.Cells("Address_Country").Value))
+                GetMaxStringWidth(slColWidth, "Athlete_Notes", .Font, Convert.ToString(oRow.Cells("Athlete_Notes").Value))
 
             Next
             Me.gridAthletes.Columns("CPA_Athlete_Number").DefaultCellStyle.Font = New Font(.Font.FontFamily, .Font.SizeInPoints, FontStyle.Bold)
