@@ -160,7 +160,7 @@ Partial Public Class frmMain
                         If Not IsDBNull(oRow.Cells("HeightVal").Value) Then
                             If Trim(CStr(oRow.Cells("HeightVal").Value)) = "" Then
                                 oRow.DefaultCellStyle = oHeightMissingStatusStyle
-                            ElseIf Trim(CStr(oRow.Cells("HeightLocked").Value)) = "" Then
+                            ElseIf Trim(Convert.ToString(oRow.Cells("HeightLocked").Value)) = "" Then
                                 oRow.DefaultCellStyle = oRowStatusBoldStyle
                             End If
                         Else
