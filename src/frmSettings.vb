@@ -626,9 +626,9 @@ Public Class frmSettings
             ' turns into a name and slCategoryOrderNew turns into the new two-digit position.
             For Each vSet In slClassOrderTables
                 ' The counter is increased before each use, so the first class of a category gets
-                ' NN "02". For example, a category moved to the second row gives "02-02", "02-03",
+                ' NN "01". For example, a category moved to the second row gives "02-01", "02-02",
                 ' and so on.
-                iCounter = 1
+                iCounter = 0
                 dtTempDataTable = CType(vSet.Value, DataTable)
                 For Each vRow In dtTempDataTable.Rows
                     arrClasses = Split(vRow("ClassCodeList").ToString, ",")
@@ -778,10 +778,14 @@ Public Class frmSettings
 
         'Finally save Settings
         Try
-            ' Any exception from saving the general settings is swallowed, and the dialog still
+            ' Any exception from saving the general settings is shown, and the dialog still
             ' closes.
             frmMain.objSettings.SaveSettings()
         Catch ex As Exception
+            Cursor.Current = Cursors.Default
+            Cursor = Cursors.Default
+            System.Windows.Forms.Application.DoEvents()
+            MessageBox.Show("Error saving Settings:" & vbCrLf & vbCrLf & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' The main data is reloaded when the schedule order changed or either override switch
