@@ -72,12 +72,13 @@ Public Class frmWebBrowser
 
         If wbMain.IsBusy = True Then Exit Sub
         If frmReg Is Nothing Then Exit Sub
+        If wbMain.Document.GetElementById("btnLookup") Is Nothing Then Exit Sub
         If wbMain.Document.GetElementById("btnLookup").InnerHtml.Contains("search.svg") = False Then Exit Sub
 
         'pull out the text between the ARRAY BEGIN and ARRAY END comments
         Dim strDisplayArray As String = wbMain.Document.Body.InnerHtml
-        ' Index 1 is the text after the begin marker. If the marker is absent, Split returns a
-        ' single element and this line throws.
+        If strDisplayArray Is Nothing OrElse strDisplayArray.Contains("<!-- ARRAY BEGIN -->") = False Then Exit Sub
+        ' Index 1 is the text after the begin marker, which is known to be present here.
         strDisplayArray = Split(strDisplayArray, "<!-- ARRAY BEGIN -->")(1)
         strDisplayArray = Split(strDisplayArray, "<!-- ARRAY END -->")(0)
         strDisplayArray = strDisplayArray.Replace("<!--", "")
