@@ -1357,7 +1357,7 @@ Public Module modCommon
                 End While
                 rs.Close()
             Catch ex As Exception
-                slCategories = New SortedList
+                slActiveCategories = New SortedList
             End Try
         End If
 
@@ -1424,7 +1424,7 @@ Public Module modCommon
         Dim p As IntPtr = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(My.Resources.MW_Font.Length)
         System.Runtime.InteropServices.Marshal.Copy(My.Resources.MW_Font, 0, p, My.Resources.MW_Font.Length)
         col.AddMemoryFont(p, My.Resources.MW_Font.Length)
-        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(p)
+        ' The unmanaged copy stays allocated while the collection refers to it.
 
         LoadFont = New Font(col.Families(0).Name, size, style)
 
@@ -1546,7 +1546,7 @@ Public Module modCommon
         strRet = strRet.Replace("Ъ", "A")
         strRet = strRet.Replace("Ы", "I")
         strRet = strRet.Replace("Ь", "Y")
-        strRet = strRet.Replace("Э", "e")
+        strRet = strRet.Replace("Э", "E")
         strRet = strRet.Replace("Ю", "Yu")
         strRet = strRet.Replace("Я", "Ya")
 
