@@ -177,6 +177,7 @@ Module modOleDb
         Catch exc As Exception
             ' Any failure drops the connection, but only an OleDbException carrying the error code
             ' below raises the in-use message.
+            cnOleCon.Close()
             cnOleCon = Nothing
             If TypeOf exc Is OleDbException Then
                 ' This is the one error code treated as the file being open elsewhere or
@@ -266,10 +267,10 @@ Module modOleDb
                 OleColData = New MW_ColumnData
                 With OleColData
                     .Code = rs_MW_TableSchema("COLUMN_NAME")
-                    ' Code 3 maps to ctNumber, code 7 to ctDate, and any other code, such as 21,
-                    ' to ctText.
+                    ' Codes 2 to 6, 17 and 131 map to ctNumber, code 7 to ctDate, and any other
+                    ' code, such as 21, to ctText.
                     Select Case rs_MW_TableSchema("DATA_TYPE")
-                        Case "3"  'long
+                        Case "2", "3", "4", "5", "6", "17", "131"  'integer, long, single, double, currency, byte, decimal
                             .DataType = Column_DataType.ctNumber
                         Case "7"  'date
                             .DataType = Column_DataType.ctDate
@@ -288,8 +289,8 @@ Module modOleDb
         GetOleDbColumns = slOleDbColumns
     End Function
     ''' <summary>
-    ''' Replaces NULLs with empty strings, one UPDATE per column, in every column except ID of every
-    ''' table except MW_Settings; both names are matched without regard to case. GetOleDbColumns
+    ''' Replaces NULLs with empty strings, one UPDATE per column, in every text column except ID of
+    ''' every table except MW_Settings; both names are matched without regard to case. GetOleDbColumns
     ''' re-reads the table list and checks the connection once per table. A single command object is
     ''' reused and only its text changes.
     ''' </summary>
@@ -306,10 +307,11 @@ Module modOleDb
         For Each itmTable In slTables
             If itmTable.Key.ToString.ToUpper <> "MW_SETTINGS" Then
                 slColumns = GetOleDbColumns(itmTable.Key)
+                cmdDBUpdate.Connection = frmMain.cnEventFile
 
 
                 For Each itmColumn In slColumns
-                    If itmColumn.Key.ToString.ToUpper <> "ID" Then
+                    If itmColumn.Key.ToString.ToUpper <> "ID" AndAlso DirectCast(itmColumn.Value, MW_ColumnData).DataType = Column_DataType.ctText Then
                         ' For example, table Athletes and column Club give UPDATE [Athletes] SET
                         ' [Club] = '' WHERE [Club] IS NULL.
                         cmdDBUpdate.CommandText = "UPDATE [" & itmTable.Key & "] SET [" & itmColumn.Key & "] = '' WHERE [" & itmColumn.Key & "] IS NULL"
