@@ -174,7 +174,7 @@ Partial Module modReports
                         ' intCounterModded = 1) the number goes at 0.75 + 11 = 11.75in and the
                         ' name at 2.79 + 11 = 13.79in. Math.Round keeps each offset to two
                         ' decimals.
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(0.75 + (intCounterModded * dblCertHeight), 2) & "in;""><center>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(0.75 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;""><center>")
                         .AppendLine(vbTab & vbTab & vbTab & "    <table cellpadding=""0"" cellspacing=""0"" border=""0"" style=""width:6.5in;"">")
                         .AppendLine(vbTab & vbTab & vbTab & "        <tr>")
                         ' The left cell is an empty spacer, so the number sits at the right of the
@@ -184,12 +184,12 @@ Partial Module modReports
                         .AppendLine("                 </tr>")
                         .AppendLine(vbTab & vbTab & vbTab & "    </table>")
                         .AppendLine(vbTab & vbTab & vbTab & "</center></div>")
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(2.79 + (intCounterModded * dblCertHeight), 2) & "in;"">" & Trim(CStr(diTemp.Value)) & "</div>")
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(3.31 + (intCounterModded * dblCertHeight), 2) & "in;"">" & Trim(strContestName) & "</div>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(2.79 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;"">" & Trim(CStr(diTemp.Value)) & "</div>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(3.31 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;"">" & Trim(strContestName) & "</div>")
                         ' The country name is looked up with the ContestCountry setting as the
                         ' key. A SortedList gives Nothing for a missing key, and CStr turns that
                         ' into an empty string, so the line then starts with " - ".
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(3.83 + (intCounterModded * dblCertHeight), 2) & "in;"">" & Trim(CStr(slCountryNames(frmMain.slEventSettings.Item("ContestCountry")))) & " - " & Trim(strContestDate) & "</div>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(3.83 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;"">" & Trim(CStr(slCountryNames(frmMain.slEventSettings.Item("ContestCountry")))) & " - " & Trim(strContestDate) & "</div>")
                         .AppendLine(vbTab & vbTab & vbTab & "<!-- End Top Certificate -->")
                         .AppendLine("")
                         .AppendLine(vbTab & vbTab & vbTab & "<br />")
@@ -219,7 +219,7 @@ Partial Module modReports
                         ' The bottom offsets run from 6in: number at 6, name at 8.06, contest at
                         ' 8.58 and country and date at 9.1. For the second competitor (page index
                         ' 0) these are used as they stand.
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(6 + (intCounterModded * dblCertHeight), 2) & "in;""><center>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(6 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;""><center>")
                         .AppendLine(vbTab & vbTab & vbTab & "    <table cellpadding=""0"" cellspacing=""0"" border=""0"" style=""width:6.5in;"">")
                         .AppendLine(vbTab & vbTab & vbTab & "        <tr>")
                         .AppendLine("                     <td style=""width:50%;text-align:left;padding-left:0.25in;"">&nbsp;</td>")
@@ -227,9 +227,9 @@ Partial Module modReports
                         .AppendLine("                 </tr>")
                         .AppendLine(vbTab & vbTab & vbTab & "    </table>")
                         .AppendLine(vbTab & vbTab & vbTab & "</center></div>")
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(8.06 + (intCounterModded * dblCertHeight), 2) & "in;"">" & Trim(CStr(diTemp.Value)) & "</div>")
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(8.58 + (intCounterModded * dblCertHeight), 2) & "in;"">" & Trim(strContestName) & "</div>")
-                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(9.1 + (intCounterModded * dblCertHeight), 2) & "in;"">" & Trim(CStr(slCountryNames(frmMain.slEventSettings.Item("ContestCountry")))) & " - " & Trim(strContestDate) & "</div>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(8.06 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;"">" & Trim(CStr(diTemp.Value)) & "</div>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(8.58 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;"">" & Trim(strContestName) & "</div>")
+                        .AppendLine(vbTab & vbTab & vbTab & "<div class=""mw_CertificateField"" style=""top:" & Math.Round(9.1 + (intCounterModded * dblCertHeight), 2).ToString(System.Globalization.CultureInfo.InvariantCulture) & "in;"">" & Trim(CStr(slCountryNames(frmMain.slEventSettings.Item("ContestCountry")))) & " - " & Trim(strContestDate) & "</div>")
                         .AppendLine(vbTab & vbTab & vbTab & "<!-- End Bottom Certificate -->")
 
                         bIsTopCertificate = True
