@@ -377,7 +377,7 @@ Partial Module modReports
                                 processChrome = Process.Start(processChromeInfo)
 
                                 'Release the viewer process handle
-                                processChrome.Dispose()
+                                If processChrome IsNot Nothing Then processChrome.Dispose()
                             End If
                         Catch ex As Exception
                             booSuccess = False
