@@ -296,6 +296,7 @@ Partial Module modReports
                         ' check below only runs once rendering is finished. If no PDF was
                         ' produced, nothing opens and no message is shown.
                         pdfProcess.WaitForExit()
+                        pdfProcess.Dispose()
                         'If it renders then try to open...if it's open, locked, etc. then display error messages here...
                         Try
                             'Try and open the newly rendered PDF
