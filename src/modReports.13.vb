@@ -58,10 +58,11 @@ Partial Module modReports
                 ' category, so other "MEN'S PHYSIQUE - ..." rows still pass the prefix test below.
                 If strCategory = "NOVICE" Then strCategory = Trim(arrClasses(1)).ToUpper
 
-                ' A novice row of the current category is listed only as "Novice", without its
-                ' category part.
+                ' A novice row of the current category is listed as "Novice", without its category
+                ' part; in expeditor mode the current category code and strDelim go in front.
                 If drList.Item("CPA_Class").ToString.ToUpper = "NOVICE - " & Trim(arrClasses(0)).ToUpper Then
                     If Not Trim(strValidCrossoverEntries) = "" Then strValidCrossoverEntries = Trim(strValidCrossoverEntries) & ", "
+                    If bExpeditorMode Then strValidCrossoverEntries = strValidCrossoverEntries & GetCategoryABB(Trim(arrClasses(0)).ToUpper) & strDelim
                     strValidCrossoverEntries = strValidCrossoverEntries & "Novice"
                 ElseIf drList.Item("CPA_Class").ToString.ToUpper.StartsWith(strCategory) Or bExpeditorMode Then
                     If Not Trim(strValidCrossoverEntries) = "" Then strValidCrossoverEntries = Trim(strValidCrossoverEntries) & ", "
@@ -211,7 +212,7 @@ Partial Module modReports
     ''' </summary>
     Public Function GetClassAwardsData() As SortedList
 
-        Dim rsClassAwards As OleDbDataReader
+        Dim rsClassAwards As OleDbDataReader = Nothing
         Dim myCommand As OleDbCommand
 
         Dim slReturnClassAwards As New SortedList
@@ -233,6 +234,7 @@ Partial Module modReports
                     rsClassAwards.Close()
                     myCommand = Nothing
                 Catch ex As Exception
+                    If rsClassAwards IsNot Nothing Then rsClassAwards.Close()
                 End Try
             End If
         End If
@@ -244,7 +246,7 @@ Partial Module modReports
     ''' frmMain.bIFBBProMode is set; otherwise the list is always empty.
     ''' </summary>
     Private Function GetClassPosingData() As SortedList
-        Dim rsClassPosing As OleDbDataReader
+        Dim rsClassPosing As OleDbDataReader = Nothing
         Dim myCommand As OleDbCommand
 
         Dim slReturnClassPosing As New SortedList
@@ -267,6 +269,7 @@ Partial Module modReports
                         rsClassPosing.Close()
                         myCommand = Nothing
                     Catch ex As Exception
+                        If rsClassPosing IsNot Nothing Then rsClassPosing.Close()
                     End Try
                 End If
             End If
@@ -283,7 +286,7 @@ Partial Module modReports
 
         Dim ValroDexScore As String
         Dim OverallScore As String
-        Dim rs As OleDbDataReader
+        Dim rs As OleDbDataReader = Nothing
         Dim returnstring As String = ""
 
         Try
@@ -309,6 +312,7 @@ Partial Module modReports
             End While
             rs.Close()
         Catch ex As Exception
+            If rs IsNot Nothing Then rs.Close()
         End Try
         GetProScores = returnstring
     End Function
