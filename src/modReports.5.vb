@@ -150,10 +150,10 @@ Partial Module modReports
 
             .AppendLine("       <script language=""javascript"">")
 
-            ' Any exception inside the group loop ends processing of the remaining groups, but the
-            ' script, body and html closing tags after the Try are still written.
-            Try
-                For Each oDictionary As DictionaryEntry In slCrossoversGroups
+            ' An exception inside one group ends processing of that group only, is reported, and the
+            ' remaining groups and the script, body and html closing tags are still written.
+            For Each oDictionary As DictionaryEntry In slCrossoversGroups
+                Try
                     iOffset = 0
                     slClass1 = New SortedList
                     slClass2 = New SortedList
@@ -188,6 +188,9 @@ Partial Module modReports
                                     slClass1.Add(CInt(Val(strCrossoverParts(1))), Trim(strCrossoverParts(0)))
                                 Else
                                     iOffset += 1
+                                    Do While slClass1.ContainsKey(CInt(Val(strCrossoverParts(1))) + iOffset)
+                                        iOffset += 1
+                                    Loop
                                     slClass1.Add(CInt(Val(strCrossoverParts(1))) + iOffset, Trim(strCrossoverParts(0)))
                                 End If
 
@@ -195,6 +198,9 @@ Partial Module modReports
                                     slClass2.Add(CInt(Val(strCrossoverParts(2))), Trim(strCrossoverParts(0)))
                                 Else
                                     iOffset += 1
+                                    Do While slClass2.ContainsKey(CInt(Val(strCrossoverParts(2))) + iOffset)
+                                        iOffset += 1
+                                    Loop
                                     slClass2.Add(CInt(Val(strCrossoverParts(2))) + iOffset, Trim(strCrossoverParts(0)))
                                 End If
                             End If
@@ -237,10 +243,10 @@ Partial Module modReports
 
                     ' Position p is used as an index into slClass1 and slClass2, so the two
                     ' athletes compared are the ones in the same ranked position in each class.
-                    For p = 0 To slGroupData.Count - 1
+                    For p = 0 To slClass1.Count - 1
                         bKeepFinals = True
                         bSkip = False
-                        For Each strPart As String In Split(slGroupData.GetByIndex(p), "|")
+                        For Each strPart As String In Split(slClass1.GetByIndex(p), "|")
                             ' A row with NS, DQ or a blank part is not compared.
                             If Trim(strPart) = "NS" Or Trim(strPart) = "DQ" Or Trim(strPart) = "" Then
                                 bSkip = True
@@ -248,8 +254,7 @@ Partial Module modReports
                         Next strPart
 
                         If Not bSkip Then
-                            ' If p is past the end of either class list, GetByIndex throws, and
-                            ' this Catch leaves that row without highlighting.
+                            ' An error in the comparison leaves that row without highlighting.
                             Try
                                 ' Different athletes at the same rank in the two classes means the
                                 ' order changed. If either key is 16 or higher, the row is kept
@@ -280,10 +285,10 @@ Partial Module modReports
                     Next p
 
 
-                Next oDictionary
-            Catch exGroup As Exception
-
-            End Try
+                Catch exGroup As Exception
+                    MessageBox.Show("Crossover group " & oDictionary.Key & ": " & exGroup.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
+            Next oDictionary
 
             ' These tags close the script, the body and the document, so the crossover page is
             ' complete once this method returns.
