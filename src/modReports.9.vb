@@ -873,6 +873,7 @@ Partial Module modReports
 									.AppendLine("                   &nbsp;")
 								End If
 							End If
+							.AppendLine("               </td>")
 						Else
 							' Single-top-body rows leave the placing side blank. In the pro men's
 							' open, competitors outside the cut get grey blanks to match their
@@ -885,7 +886,6 @@ Partial Module modReports
 								.AppendLine(vbTab & vbTab & vbTab & vbTab & "<td class=""mw_TableContent"" style=""text-align:left;border-left:0;border-top:" & IIf(i = 1, "1pt solid #000000", "0") & ";" & IIf(Not i Mod 2 = 0, "background-color: #f7f7f7;", "") & """>&nbsp;</td>")
 							End If
 						End If
-						.AppendLine("               </td>")
 					End If
 					.AppendLine(vbTab & vbTab & vbTab & "</tr>")
 				Next entCompetitor
