@@ -20,6 +20,7 @@ Public Class mw_AwardToggle_Element
     ''' drop-down on class rows. Changing it later has no effect until InitializeElement runs again.
     ''' </summary>
     Public bIFBBProMode As Boolean = False
+    Private bTitleAwardsShifted As Boolean = False
 
     ''' <summary>
     ''' Chooses which of the four layouts InitializeElement applies to the row.
@@ -156,9 +157,12 @@ Public Class mw_AwardToggle_Element
                     .lblTitleAwards.Text = .lblTitleAwards.Text.ToUpper
                     .lblTitleAwards.Visible = True
                     .lblTitleAwards.BringToFront()
-                    ' The shift is relative to the label's current position, so each call of
-                    ' InitializeElement on a group row moves it 5 more pixels right.
-                    .lblTitleAwards.Location = New Point(.lblTitleAwards.Location.X + 5, .lblTitleAwards.Location.Y)
+                    ' The shift is relative to the label's current position, so it is applied
+                    ' only on the first call of InitializeElement on a group row.
+                    If Not bTitleAwardsShifted Then
+                        .lblTitleAwards.Location = New Point(.lblTitleAwards.Location.X + 5, .lblTitleAwards.Location.Y)
+                        bTitleAwardsShifted = True
+                    End If
 
                     If bIFBBProMode = True Then
                         Me.lblPosing.Visible = True
