@@ -156,7 +156,7 @@ Public Class ucScoreCardClass
             Try
 
                 ' Every athlete is queried, even those coded 888 or 999 that get no row. Any
-                ' database error is swallowed and leaves strOut2 as it was.
+                ' database error is shown to the user and leaves strOut2 as it was.
                 ocResults = New System.Data.OleDb.OleDbCommand
                 OleDbCheckConnection()
                 ocResults.Connection = frmMain.cnEventFile
@@ -238,7 +238,7 @@ Public Class ucScoreCardClass
                 drResults.Close()
                 ocResults = Nothing
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Only athletes not coded 888 or 999 get a row. The same filter is used in GetScores.
@@ -246,6 +246,7 @@ Public Class ucScoreCardClass
 
                 iCntr += 1
                 ' strOut holds the saved placings for judges 1 to 5 at indexes 0 to 4.
+                If strOut2 = "" Then strOut2 = strDelim & strDelim & strDelim & strDelim
                 strOut = Microsoft.VisualBasic.Split(strOut2, strDelim)
 
                 ' The control grows by one row height so the host can lay the cards out one below
@@ -609,9 +610,9 @@ Public Class ucScoreCardClass
             If Val(Trim(CType(sender, TextBox).Text)) = 0 Then CType(sender, TextBox).Text = ""
             If Val(Trim(CType(sender, TextBox).Text)) > 16 Then CType(sender, TextBox).Text = "16"
 
-            ' Leading zeros are removed only from entries longer than two characters. For example,
+            ' Leading zeros are removed from entries longer than one character. For example,
             ' "007" has Val 7, its text differs from "7", and it is rewritten as "7".
-            If CType(sender, TextBox).Text <> "" And CType(sender, TextBox).Text.Length > 2 Then
+            If CType(sender, TextBox).Text <> "" And CType(sender, TextBox).Text.Length > 1 Then
                 If CInt(Trim(CType(sender, TextBox).Text)).ToString <> Trim(CType(sender, TextBox).Text) Then
                     CType(sender, TextBox).Text = CInt(Trim(CType(sender, TextBox).Text)).ToString
                 End If
