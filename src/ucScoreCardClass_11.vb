@@ -251,6 +251,7 @@ Public Class ucScoreCardClass_11
                 dr.Close()
                 cmd = Nothing
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Excluded athletes still had their placings read, but they get no row, no controls
@@ -262,6 +263,7 @@ Public Class ucScoreCardClass_11
                 ' Expects eleven fields, one per judge: index 0 is judge 1 and index 10 is judge
                 ' 11.
                 Dim strJudgeScores() As String = Split(strData, strDelim)
+                If UBound(strJudgeScores) < 10 Then ReDim Preserve strJudgeScores(10)
 
                 ' Grows the control by one row height plus 5 pixels, matching the iY step, so
                 ' every row stays inside it. From the designer height of 76, three rows give 76 +
