@@ -244,6 +244,7 @@ Public Class ucScoreCardClass_7
                 iCnt += 1
                 ' Index n-1 of this array feeds the Judge n box below.
                 strScoreValues = Split(strText, strDelim)
+                If UBound(strScoreValues) < 6 Then ReDim Preserve strScoreValues(6)
 
                 'Scale the scorecard vertical to fit all competitors...
                 Me.Height = Me.Height + pnCompetitorNum.Height + 5
