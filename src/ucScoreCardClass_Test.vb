@@ -162,7 +162,7 @@ Public Class ucScoreCardClass_Test
                 cmdLoadData.Connection = frmMain.cnEventFile
                 cmdLoadData.CommandText = "SELECT * FROM [MW_Registrations] WHERE [ID] = " & MSAccessSafe(aData(0), True)
 
-                Dim dataReader As OleDb.OleDbDataReader = cmdLoadData.ExecuteReader()
+                Using dataReader As OleDb.OleDbDataReader = cmdLoadData.ExecuteReader()
                 While dataReader.Read()
                     ' The column read depends on the mode: "TestJudge_Overall_<key>" in overall
                     ' mode, "TestJudge_<key>_R2" in fitness round 2, and "TestJudge_<key>"
@@ -203,9 +203,11 @@ Public Class ucScoreCardClass_Test
                 End While
 
                 dataReader.Close()
+                End Using
                 cmdLoadData = Nothing
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Excluded athletes add nothing to the control: no height, no labels and no cells.
@@ -214,6 +216,7 @@ Public Class ucScoreCardClass_Test
                 iCompNum += 1
 
                 Dim aScoreData() As String = Split(strData, strDelim)
+                ReDim Preserve aScoreData(slTestJudges.Count - 1)
                 Me.Height += pnCompetitorNum.Height + 5
 
                 ' Each rendered row adds the height of the header panel plus 5 pixels to the

@@ -8,6 +8,7 @@ Namespace Global.System.Data.OleDb
     ''' closes any reader still open when it closes.
     ''' </summary>
     Public Class OleDbDataReader
+        Implements IDisposable
         Private ReadOnly cmdSqlite As SqliteCommand
         Private ReadOnly rdrSqlite As SqliteDataReader
         Private ReadOnly cnOwner As OleDbConnection
@@ -49,6 +50,10 @@ Namespace Global.System.Data.OleDb
             rdrSqlite.Close()
             cmdSqlite.Dispose()
             cnOwner.Readers.Remove(Me)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Close()
         End Sub
     End Class
 
