@@ -589,6 +589,7 @@ Public Class ucScoreClass
                 CreateOverallScorecardPDF(Trim(strClassName), slAthletes)
 
             Catch ex As Exception
+                MessageBox.Show("Error: " & ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         Else
@@ -620,6 +621,7 @@ Public Class ucScoreClass
 
                 iTmp = iTmp + 1
                 strTmp2 = ""
+                strClass = ""
                 strTemp = Split(Trim(objADE.Key), "|")
                 strTmp2 = strTmp2 & Trim(strTemp(1))
                 CMD.Parameters.Clear()
