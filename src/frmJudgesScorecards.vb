@@ -396,6 +396,7 @@ Public Class frmJudgesScorecards
                 .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                 .ShowDialog(Me)
             End With
+            frmN.Dispose()
         End If
 
         If bMissingData = False Then
@@ -428,6 +429,7 @@ Public Class frmJudgesScorecards
                                 .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                                 .ShowDialog(Me)
                             End With
+                            frmN.Dispose()
                             Exit For
                         ElseIf Val(strJudgeValue) = 16 Then
                             ' 16 is stored once so the contiguity check below can find it.
@@ -462,6 +464,7 @@ Public Class frmJudgesScorecards
                                     .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                                     .ShowDialog(Me)
                                 End With
+                                frmN.Dispose()
                                 Exit For
                             End If
                         Next
@@ -587,6 +590,7 @@ Public Class frmJudgesScorecards
                     .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                     .ShowDialog(Me)
                 End With
+                frmN.Dispose()
             End If
 
             ' Submit is enabled only here, after a calculation with no check failure.

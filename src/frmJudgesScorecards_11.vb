@@ -459,6 +459,7 @@ Public Class frmJudgesScorecards_11
                 .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                 .ShowDialog(Me)
             End With
+            frmError.Dispose()
 
         End If
 
@@ -507,6 +508,8 @@ Public Class frmJudgesScorecards_11
                                 .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                                 .ShowDialog(Me)
                             End With
+                            frmError.Dispose()
+                            Exit For
 
                         Else
 
@@ -563,6 +566,8 @@ Public Class frmJudgesScorecards_11
                                         .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                                         .ShowDialog(Me)
                                     End With
+                                    frmError.Dispose()
+                                    Exit For
 
                                 End If
 
@@ -750,6 +755,7 @@ Public Class frmJudgesScorecards_11
                     .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
                     .ShowDialog(Me)
                 End With
+                frmTies.Dispose()
 
             End If
 

@@ -427,6 +427,7 @@ Public Class frmJudgesScorecards_7
                                 .ShowDialog(Me)
                                 .Dispose()
                             End With
+                            Exit For
 
                         ElseIf Val(strBuffer) = 16 Then
                             If Not slJudgeValues.ContainsKey(strBuffer) Then slJudgeValues.Add(strBuffer, strBuffer)
@@ -453,6 +454,7 @@ Public Class frmJudgesScorecards_7
                                         .ShowDialog(Me)
                                         .Dispose()
                                     End With
+                                    Exit For
 
                                 End If
                             End If

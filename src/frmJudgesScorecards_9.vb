@@ -429,6 +429,7 @@ Public Class frmJudgesScorecards_9
                 .FormBorderStyle = FormBorderStyle.FixedSingle
                 .ShowDialog(Me)
             End With
+            frmNotify.Dispose()
         End If
 
         'Check scores for duplicates
@@ -462,6 +463,7 @@ Public Class frmJudgesScorecards_9
                                 .FormBorderStyle = FormBorderStyle.FixedSingle
                                 .ShowDialog(Me)
                             End With
+                            frmNotify.Dispose()
                             Exit For
                         ElseIf Val(strScore) = 16 Then
                             ' 16 is stored once so the contiguity check can find it, and further
@@ -495,6 +497,7 @@ Public Class frmJudgesScorecards_9
                                         .FormBorderStyle = FormBorderStyle.FixedSingle
                                         .ShowDialog(Me)
                                     End With
+                                    frmNewNotify.Dispose()
                                     Exit For
                                 End If
                             End If
@@ -632,6 +635,7 @@ Public Class frmJudgesScorecards_9
                     .FormBorderStyle = FormBorderStyle.FixedSingle
                     .ShowDialog(Me)
                 End With
+                frmNewNotify.Dispose()
             End If
 
             ' Submit is enabled only after a run that passed every check.
