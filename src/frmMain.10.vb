@@ -353,6 +353,7 @@ Partial Public Class frmMain
                     bOk = True
                 End If
             End With
+            frmWarning.Dispose()
         End If
         If bOk Then
             Select Case strActiveMenuItemKey
@@ -414,6 +415,7 @@ Partial Public Class frmMain
                         ' Restores the default cursor once the modal dialog has closed.
                         Cursor.Current = Cursors.Default
                     End With
+                    frmReg.Dispose()
                 Case "CLASSES"
                     ' The selected row's ClassGroup and ClassName are handed over as strCategory
                     ' and strInsertAfter. With no row selected, both keep the dialog's defaults.
@@ -426,6 +428,7 @@ Partial Public Class frmMain
                         .StartPosition = FormStartPosition.CenterParent
                         .ShowDialog(Me)
                     End With
+                    frmClass.Dispose()
                 Case "REGISTRATIONS"
                     'add a registration for a selected athlete...
                     Dim frmReg As New frmRegistration
@@ -467,6 +470,7 @@ Partial Public Class frmMain
                         .ShowDialog(Me)
                         Cursor.Current = Cursors.Default
                     End With
+                    frmReg.Dispose()
             End Select
         End If
     End Sub
