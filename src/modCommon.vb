@@ -1270,7 +1270,7 @@ Public Module modCommon
                     ' value".
                     strArray = Split(Trim(strCustomFields).Replace(vbCrLf, " ").Replace(vbCr, " "), vbLf)
                     For Each strField In strArray
-                        strFieldKeyValue = Split(Trim(strField), " = ")
+                        strFieldKeyValue = Split(Trim(strField), " = ", 2)
                         If strFieldKeyValue.Length >= 2 Then
                             ' When slCustomFieldsComboValues has an entry for "key|value", its
                             ' mapped value is used in place of the raw value. For each key, the
