@@ -809,9 +809,9 @@ Public Class ucScoreCardClass_11
             If Val(Trim(CType(sender, TextBox).Text)) > 16 Then
                 CType(sender, TextBox).Text = "16"
             End If
-            ' After the clamp, only leading zeros can make the text longer than two characters:
-            ' "005" is rewritten as "5" and "016" as "16".
-            If CType(sender, TextBox).Text <> "" And CType(sender, TextBox).Text.Length > 2 Then
+            ' After the clamp, a text longer than one character is rewritten when it has leading
+            ' zeros: "05" becomes "5" and "016" "16".
+            If CType(sender, TextBox).Text <> "" And CType(sender, TextBox).Text.Length > 1 Then
                 If CInt(Trim(CType(sender, TextBox).Text)).ToString <> Trim(CType(sender, TextBox).Text) Then CType(sender, TextBox).Text = CInt(Trim(CType(sender, TextBox).Text))
             End If
         End If

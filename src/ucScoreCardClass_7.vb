@@ -697,9 +697,9 @@ Public Class ucScoreCardClass_7
             If Val(Trim(CType(sender, TextBox).Text)) > 16 Then CType(sender, TextBox).Text = "16"
 
             'If number starts with '0', then replace with last number entered...
-            If Not CType(sender, TextBox).Text = "" And CType(sender, TextBox).Text.Length > 2 Then
-                ' Strips leading zeros only from values of three or more characters. "007" becomes
-                ' "7", while "07" stays unchanged.
+            If Not CType(sender, TextBox).Text = "" And CType(sender, TextBox).Text.Length > 1 Then
+                ' Strips leading zeros from values of two or more characters. "007" and "07" both
+                ' become "7".
                 If CInt(Trim(CType(sender, TextBox).Text)).ToString <> Trim(CType(sender, TextBox).Text) Then CType(sender, TextBox).Text = CInt(Trim(CType(sender, TextBox).Text))
             End If
         End If

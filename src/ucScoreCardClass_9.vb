@@ -807,10 +807,10 @@ Public Class ucScoreCardClass_9
                 CType(sender, TextBox).Text = "16"
             End If
 
-            ' Drops leading zeros on entries longer than two characters: "007" passes the checks
+            ' Drops leading zeros on entries longer than one character: "007" passes the checks
             ' above with Val 7, and CInt turns the text into "7". Each Text assignment re-enters
             ' this handler with the already cleaned value.
-            If CType(sender, TextBox).Text <> "" And CType(sender, TextBox).Text.Length > 2 Then
+            If CType(sender, TextBox).Text <> "" And CType(sender, TextBox).Text.Length > 1 Then
                 If CInt(Trim(CType(sender, TextBox).Text)).ToString <> Trim(CType(sender, TextBox).Text) Then
                     CType(sender, TextBox).Text = CStr(CInt(Trim(CType(sender, TextBox).Text)))
                 End If
