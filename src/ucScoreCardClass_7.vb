@@ -176,8 +176,8 @@ Public Class ucScoreCardClass_7
                 modOleDb.OleDbCheckConnection()
                 cmScore.Connection = frmMain.cnEventFile
                 cmScore.CommandText = "SELECT * FROM [MW_Registrations] WHERE [ID] = " & MSAccessSafe(strValues(0), True)
-                ' Any exception while querying is swallowed by the empty Catch, leaving strText as
-                ' it was for this competitor.
+                ' Any exception while querying is shown by the Catch, leaving strText as it was for
+                ' this competitor.
                 readScores = cmScore.ExecuteReader
 
                 Do While readScores.Read
@@ -235,6 +235,7 @@ Public Class ucScoreCardClass_7
                 readScores.Close()
                 cmScore = Nothing
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             'Do not add sit outs or disqualified to the scorecard...

@@ -254,7 +254,7 @@ Public Class ucScoreCardClass_9
                 rdScores.Close()
                 cmdGetScores = Nothing
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Bridelia Statistician", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Rows are built only for counted athletes. Here iAthleteCounter numbers shown rows,
@@ -263,6 +263,7 @@ Public Class ucScoreCardClass_9
                 iAthleteCounter += 1
                 ' Indexes 0 to 8 map to judges 1 to 9.
                 Dim strScores() As String = Split(strScoreList, strDelim)
+                If UBound(strScores) < 8 Then ReDim Preserve strScores(8)
 
                 ' Grows the control by one row height per shown athlete on top of its designer
                 ' height: 23 + 5 = 28 with the designer sizes.
