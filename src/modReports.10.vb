@@ -312,6 +312,7 @@ Partial Module modReports
                         ' Waiting for the process to exit keeps the temp folder from being deleted
                         ' while the converter is still reading the HTML and image.
                         pChrome.WaitForExit()
+                        pChrome.Dispose()
                     Catch ex As Exception
                         ' Start and wait failures are reported with the exception's own message,
                         ' and the method then goes on to clean up.

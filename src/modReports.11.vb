@@ -365,6 +365,7 @@ Partial Module modReports
                         ' Blocks the UI thread until the converter exits, so the PDF check below
                         ' runs only after the converter has finished writing the file.
                         processChrome.WaitForExit()
+                        processChrome.Dispose()
 
                         'Display the PDF
                         Try

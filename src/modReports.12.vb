@@ -489,6 +489,7 @@ Partial Module modReports
                         ' Blocks until the browser exits. Only then is the PDF's existence checked
                         ' and the file opened.
                         pdfProcess.WaitForExit()
+                        pdfProcess.Dispose()
                         'If it renders then try to open...if it's open, locked, etc. then display error messages here...
                         Try
                             'Try and open the newly rendered PDF

@@ -2365,6 +2365,7 @@ Partial Module modReports
                             ' counted.
                             pdfproc = Process.Start(pdfProcessCompetitorList)
                             pdfproc.WaitForExit()
+                            pdfproc.Dispose()
 
                             iDocCreateCurrent += 1
 
@@ -2398,6 +2399,7 @@ Partial Module modReports
                             Dim pdfproc As Process
                             pdfproc = Process.Start(pdfProcessExpeditorSheet)
                             pdfproc.WaitForExit()
+                            pdfproc.Dispose()
 
                             iDocCreateCurrent += 1
 
@@ -2433,6 +2435,7 @@ Partial Module modReports
                                 Dim pdfproc As Process
                                 pdfproc = Process.Start(pdfProcessCrossovers)
                                 pdfproc.WaitForExit()
+                                pdfproc.Dispose()
 
                                 iDocCreateCurrent += 1
                                 If frmDialog.bSilentMode = False Then
@@ -2470,6 +2473,7 @@ Partial Module modReports
                             Dim pdfproc As Process
                             pdfproc = Process.Start(pdfProcessScorecards)
                             pdfproc.WaitForExit()
+                            pdfproc.Dispose()
 
                             iDocCreateCurrent += 1
 
@@ -2509,6 +2513,7 @@ Partial Module modReports
                                 Dim pdfproc As Process
                                 pdfproc = Process.Start(pdfProcessFinalResultsData)
                                 pdfproc.WaitForExit()
+                                pdfproc.Dispose()
 
                                 iDocCreateCurrent += 1
                                 If frmDialog.bSilentMode = False Then
@@ -2540,6 +2545,7 @@ Partial Module modReports
                                 Dim pdfproc As Process
                                 pdfproc = Process.Start(pdfProcessMCSheet)
                                 pdfproc.WaitForExit()
+                                pdfproc.Dispose()
 
                                 iDocCreateCurrent += 1
                                 If frmDialog.bSilentMode = False Then
@@ -2570,6 +2576,7 @@ Partial Module modReports
                                 Dim pdfproc As Process
                                 pdfproc = Process.Start(pdfProcessExpFinalsSheet)
                                 pdfproc.WaitForExit()
+                                pdfproc.Dispose()
 
                                 iDocCreateCurrent += 1
                                 If frmDialog.bSilentMode = False Then
@@ -2603,6 +2610,7 @@ Partial Module modReports
                                     Dim pdfproc As Process
                                     pdfproc = Process.Start(pdfProcessFinalCrossovers)
                                     pdfproc.WaitForExit()
+                                    pdfproc.Dispose()
 
                                     iDocCreateCurrent += 1
                                     If frmDialog.bSilentMode = False Then
@@ -2652,6 +2660,7 @@ Partial Module modReports
                                 Dim pdfproc As Process
                                 pdfproc = Process.Start(pdfProcessFinalResultsDataWithOveralls)
                                 pdfproc.WaitForExit()
+                                pdfproc.Dispose()
 
                                 iDocCreateCurrent += 1
                                 If frmDialog.bSilentMode = False Then
@@ -2693,6 +2702,7 @@ Partial Module modReports
                                     Dim pdfproc As Process
                                     pdfproc = Process.Start(pdfProcessOverallScorecards)
                                     pdfproc.WaitForExit()
+                                    pdfproc.Dispose()
 
                                     iDocCreateCurrent += 1
                                     If frmDialog.bSilentMode = False Then
@@ -2728,6 +2738,7 @@ Partial Module modReports
                                     Dim pdfproc As Process
                                     pdfproc = Process.Start(pdfProcessFinalScorecards)
                                     pdfproc.WaitForExit()
+                                    pdfproc.Dispose()
 
                                     iDocCreateCurrent += 1
                                     If frmDialog.bSilentMode = False Then
