@@ -1055,6 +1055,7 @@ Public Class frmPlacingsPreview
             ByRef myCommand As OleDbCommand) As String
 
         Dim strR1R2 As String = ""
+        Dim drScore As OleDbDataReader = Nothing
 
         Try
             Dim strR1 As String = ""
@@ -1066,7 +1067,7 @@ Public Class frmPlacingsPreview
             myCommand.Parameters.Clear()
             myCommand.Parameters.AddWithValue("@CPA_Athlete_Number", Trim(strAthleteNumber))
             myCommand.Parameters.AddWithValue("@ShowSortOrder", Trim(strClassOrderIndex))
-            Dim drScore As OleDbDataReader = myCommand.ExecuteReader
+            drScore = myCommand.ExecuteReader
             While drScore.Read()
                 ' Note documentation discrepency with primary key relative to sort order
                 ' NOTE the ValroDex_Score_R1/R2 tags are NOT stored inside the encrypted archives
@@ -1090,6 +1091,7 @@ Public Class frmPlacingsPreview
             ' The reader is closed before the next call runs ExecuteReader on the same connection.
             drScore.Close()
         Catch ex As Exception
+            If drScore IsNot Nothing Then drScore.Close()
         End Try
 
         Return strR1R2
@@ -1107,6 +1109,7 @@ Public Class frmPlacingsPreview
             ByRef myCommand As OleDbCommand) As String
 
         Dim strR1R2 As String = ""
+        Dim drScore As OleDbDataReader = Nothing
 
         Try
             Dim strR1 As String = ""
@@ -1115,7 +1118,7 @@ Public Class frmPlacingsPreview
             myCommand.Parameters.Clear()
             myCommand.Parameters.AddWithValue("@CPA_Athlete_Number", Trim(strAthleteNumber))
             myCommand.Parameters.AddWithValue("@ShowSortOrder", Trim(strClassOrderIndex))
-            Dim drScore As OleDbDataReader = myCommand.ExecuteReader
+            drScore = myCommand.ExecuteReader
             While drScore.Read()
                 ' Note documentation discrepency with primary key relative to sort order
                 ' NOTE the ValroDex_Score_R1/R2 tags are NOT stored inside the encrypted archives
@@ -1146,6 +1149,7 @@ Public Class frmPlacingsPreview
             End While
             drScore.Close()
         Catch ex As Exception
+            If drScore IsNot Nothing Then drScore.Close()
         End Try
 
         Return strR1R2
