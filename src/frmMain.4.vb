@@ -323,6 +323,7 @@ Partial Public Class frmMain
 
             'Cleanup objects
             brBrush.Dispose()
+            objFont.Dispose()
             brBrush = Nothing
             center = Nothing
         End If

@@ -271,6 +271,7 @@ Partial Public Class frmMain
                     e.Graphics.DrawString(e.Value.ToString, fntColHdr, b, TextPoint)
                     ' Mono paints the rows with this same Graphics and keeps its clip, so it is cleared here.
                     e.Graphics.ResetClip()
+                    b.Dispose()
                     b = Nothing
                     TextPoint = Nothing
                     ' Marking the event handled stops the grid from drawing its own caption over
