@@ -93,7 +93,9 @@ Partial Public Class frmMain
         With gridRegistrations
 
             'Font
-            .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+            If .Font.SizeInPoints <> 10 OrElse .Font.Style <> FontStyle.Regular OrElse .Font.FontFamily.Name <> SystemFonts.MessageBoxFont.FontFamily.Name Then
+                .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+            End If
 
             'set up the row height rather than letting it auto-size
             .RowTemplate.Height = CInt(.Font.Height * 1.5)
@@ -222,7 +224,7 @@ Partial Public Class frmMain
                 End If
 
                 'optimal col widths
-                modCommon.GetMaxStringWidth(liWidths, "Athlete_Notes", .Font, CStr(oRow.Cells("Athlete_Notes").Value))
+                modCommon.GetMaxStringWidth(liWidths, "Athlete_Notes", .Font, Convert.ToString(oRow.Cells("Athlete_Notes").Value))
                 ' HeightDisplay is measured only in IFBB mode, which matches the column being
                 ' shown only in that mode further down.
                 If bIFBBProMode Then
@@ -231,10 +233,10 @@ Partial Public Class frmMain
                 ' liWidths is keyed by column name. After the loop, the width loop looks up a
                 ' visible column's name here and falls back to the column's current Width when the
                 ' name is missing.
-                modCommon.GetMaxStringWidth(liWidths, "DOB", .Font, CStr(oRow.Cells("DOB").Value))
-                modCommon.GetMaxStringWidth(liWidths, "CPA_Class", .Font, CStr(oRow.Cells("CPA_Class").Value))
+                modCommon.GetMaxStringWidth(liWidths, "DOB", .Font, Convert.ToString(oRow.Cells("DOB").Value))
+                modCommon.GetMaxStringWidth(liWidths, "CPA_Class", .Font, Convert.ToString(oRow.Cells("CPA_Class").Value))
                 modCommon.GetMaxStringWidth(liWidths, "Full_Name", .Font, CStr(oRow.Cells("Full_Name").Value))
-                modCommon.GetMaxStringWidth(liWidths, "CPA_Athlete_Number", .Font, CStr(oRow.Cells("CPA_Athlete_Number").Value))
+                modCommon.GetMaxStringWidth(liWidths, "CPA_Athlete_Number", .Font, Convert.ToString(oRow.Cells("CPA_Athlete_Number").Value))
 
             Next
 
@@ -429,7 +431,9 @@ Partial Public Class frmMain
 
         With gridClasses
             'Font
-            .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+            If .Font.SizeInPoints <> 10 OrElse .Font.Style <> FontStyle.Regular OrElse .Font.FontFamily.Name <> SystemFonts.MessageBoxFont.FontFamily.Name Then
+                .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+            End If
 
             ' NOTE: Make sure you don't set the DefaultCellStyle of the row.
             'Change the cellstyle.padding of the header (adds space between the border and text)
@@ -464,8 +468,8 @@ Partial Public Class frmMain
 
                 ' These fill liWidths by column name, for the width loop at the end of this
                 ' method.
-                modCommon.GetMaxStringWidth(liWidths, "ClassGroup", .Font, CStr(oRow.Cells("ClassGroup").Value))
-                modCommon.GetMaxStringWidth(liWidths, "ClassName", .Font, CStr(oRow.Cells("ClassName").Value))
+                modCommon.GetMaxStringWidth(liWidths, "ClassGroup", .Font, Convert.ToString(oRow.Cells("ClassGroup").Value))
+                modCommon.GetMaxStringWidth(liWidths, "ClassName", .Font, Convert.ToString(oRow.Cells("ClassName").Value))
                 modCommon.GetMaxStringWidth(liWidths, "Count", .Font, CStr(oRow.Cells("Count").Value))
 
             Next
