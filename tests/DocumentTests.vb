@@ -283,6 +283,12 @@ Public Class DocumentTests
                        Dim rows = Export(fm, fm.ExportRegistrationsDataToolstripMenuItem, "Registration Data.csv")
                        Assert.Equal("""Athlete #"",""Class"",""First Name"",""Last Name"",""Member Number"",""Phone Number"",""Country"",""Age"",""Notes"",""ClassIndex"",""Total Score"",""Placing""", rows(0).TrimStart(ChrW(&HFEFF)))
                        Assert.Contains("""12"",""Men's Bodybuilding - Masters"",""Ben"",""Rivers"",""1002"","""",""USA"",""35"","""",""2"",""5"",""1""", rows)
+                       ' A custom value keeps its own equals sign, and the line break after it is passed over.
+                       EventFiles.Exec(fm.cnEventFile, "INSERT INTO [MW_Settings] ([ListName], [ListKey], [ListValue]) VALUES ('Setting', 'CustomFieldsInfo', 'NOTE" & vbTab & "Note" & vbTab & "TEXT" & vbTab & "x')")
+                       EventFiles.Exec(fm.cnEventFile, "INSERT INTO [MW_CustomFields] ([Email_Address], [Custom_Fields]) VALUES ('ben@example.com', ?)", "NOTE = a=b" & vbCrLf)
+                       File.Delete(Path.Combine(strOut, "Spring Classic - Registration Data.csv"))
+                       rows = Export(fm, fm.ExportRegistrationsDataToolstripMenuItem, "Registration Data.csv")
+                       Assert.Contains("""12"",""Men's Bodybuilding - Masters"",""Ben"",""Rivers"",""1002"","""",""USA"",""35"","""",""2"",""5"",""1"",""a=b""", rows)
                        rows = Export(fm, fm.ExportClassRunningOrderToolStripMenuItem, "Class Running Order.csv")
                        Assert.Equal({"""Class Running Order""", "", """MEN'S BODYBUILDING""", """Open""", """Masters""", "", """BIKINI""", """Class A""", """Class B"""}, rows.Skip(1))
                        rows = Export(fm, fm.ExportClassCountsToolStripMenuItem, "Class Counts.csv")

@@ -55,6 +55,12 @@ Public Class EventFileTests
         Assert.Contains("cannot be opened exclusively", ex.Message)
         cnHeld.Close()
         ValroDex.modOleDb.OleDbConnect(strFile).Close()
+        ' A file without the settings table is refused and let go, so a second try is refused alike.
+        cnHeld = ValroDex.modOleDb.OleDbConnect(strFile)
+        EventFiles.Exec(cnHeld, "DROP TABLE [MW_Settings]")
+        cnHeld.Close()
+        Assert.Null(ValroDex.modOleDb.OleDbConnect(strFile))
+        Assert.Null(ValroDex.modOleDb.OleDbConnect(strFile))
     End Sub
 
     <Fact>
@@ -118,6 +124,9 @@ Public Class EventFileTests
                        fm.btnNextFilter.PerformClick()
                        Assert.Equal("12", fm.tsTxtFilter.Text)
                        Assert.Equal(1, fm.gridRegistrations.Rows.Count)
+                       EventFiles.Exec(fm.cnEventFile, "UPDATE [MW_Registrations] SET [CPA_Athlete_Number] = '21A' WHERE [CPA_Athlete_Number] = '21'")
+                       fm.btnNextFilter.PerformClick()
+                       Assert.Equal("21", fm.tsTxtFilter.Text)
                        fm.btnRemoveFilter.PerformClick()
                        Assert.Equal(4, fm.gridRegistrations.Rows.Count)
 

@@ -208,6 +208,7 @@ Public Class RegistrationTests
                    fm.AddToolStripMenuItem.PerformClick()
                    Dim row = fm.gridClasses.SelectedRows(0)
                    Assert.Equal("Novice", row.Cells("ClassName").Value)
+                   EventFiles.Exec(fm.cnEventFile, "UPDATE [MW_Classes] SET [ClassOrderPro] = '1-002' WHERE [ClassName] = 'Novice'")
                    OnDialog(Of frmClass)(Sub(fc)
                                              Assert.Equal("Edit Class", fc.Text)
                                              fc.txtClassName.Text = "Novice Tall"
@@ -216,7 +217,7 @@ Public Class RegistrationTests
                    Ui.Raise(fm.gridClasses, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, row.Index))
                    Assert.Equal("Novice Tall", fm.gridClasses.SelectedRows(0).Cells("ClassName").Value)
                End Sub)
-        Assert.Equal("U-DEF-1|MEN'S BODYBUILDING|1-001", Query(strFile, "SELECT [ClassCode] || '|' || [ClassGroup] || '|' || [ClassOrder] FROM [MW_Classes] WHERE [ClassName] = 'Novice Tall'"))
+        Assert.Equal("U-DEF-1|MEN'S BODYBUILDING|1-001|1-002", Query(strFile, "SELECT [ClassCode] || '|' || [ClassGroup] || '|' || [ClassOrder] || '|' || [ClassOrderPro] FROM [MW_Classes] WHERE [ClassName] = 'Novice Tall'"))
     End Sub
 
     <Fact>

@@ -218,7 +218,8 @@ Public Class ScoringTests
                                     Assert.Equal("Incomplete scores for athletes|#11 - Adam Stone" & vbNewLine & "#21 - Cara Hill" & vbNewLine & "#22 - Dana Lane" & vbNewLine & "#23 - Eve Lane" & vbNewLine & "#24 - Fay Lane" & vbNewLine & " // ", seen())
 
                                     Fill(calc, TiedCard)
-                                    card.Controls("5_Judge2").Text = "1"
+                                    card.Controls("5_Judge2").Text = "01"
+                                    Assert.Equal("1", card.Controls("5_Judge2").Text)
                                     Assert.Equal(ColorTranslator.FromHtml("#ff8d8d"), card.Controls("4_Judge2").BackColor)
                                     seen = AnswerNext()
                                     Press(calc, "btnCalculate")
@@ -606,12 +607,17 @@ Public Class ScoringTests
 
     <Fact>
     Public Sub ResultsForTheExportsReadTheClassAndAthleteNumber()
-        Dim strFile = ScoringFile(AddColumns("ValroDex_Score", "ValroDex_Overall_Score").Concat({"UPDATE [MW_Registrations] SET [ValroDex_Score] = CAST(30 - [ID] AS TEXT)"}).ToArray())
+        Dim strFile = ScoringFile(AddColumns("ValroDex_Score", "ValroDex_Overall_Score").Concat({"UPDATE [MW_Registrations] SET [ValroDex_Score] = CAST(30 - [ID] AS TEXT)",
+            "INSERT INTO [MW_Registrations] ([First_Name], [Last_Name], [Email_Address], [DOB], [CPA_Class], [CPA_Class_Code], [CPA_Athlete_Number], [ShowSortOrder], [RecordStatus], [ValroDex_Score], [ValroDex_Overall_Score]) VALUES ('Gus', 'Lane', 'gus@example.com', '30', 'Men''s Bodybuilding - Open', 'MBB-O', '13', '1', '1', '3', '')",
+            "UPDATE [MW_Registrations] SET [ValroDex_Score] = [ID], [ValroDex_Overall_Score] = [ID] WHERE [ID] < 3"}).ToArray())
         Ui.Run(Sub()
                    Dim fm = EventFiles.OpenInMainWindow(strFile)
                    Try
                        Dim r = New ValroDex.clsResults With {.objConn = fm.cnEventFile}.GetContestResult("4", True, "Bikini - Class A")
                        Assert.Equal("11 Bikini Class A 4 26", String.Join(" ", r.strAthleteNum, r.strCategory, r.strClass, r.strPlacing, r.strTotalScore))
+                       ' Pro Open: Ben's 2 + 2 ranks behind Adam's 1 + 1, and #13, out of the finals with 3, takes no place.
+                       r = New ValroDex.clsResults With {.objConn = fm.cnEventFile, .bIFBBProMode = True}.GetContestResult("2", True, "Men's Bodybuilding - Open")
+                       Assert.Equal("2", r.strPlacing)
                    Finally
                        EventFiles.CloseMainWindow(fm)
                    End Try
