@@ -39,9 +39,7 @@ Partial Public Class frmMain
             .SelectionForeColor = Color.Black
         End With
         With Me.gridAthletes
-            If .Font.SizeInPoints <> 10 OrElse .Font.Style <> FontStyle.Regular OrElse .Font.FontFamily.Name <> SystemFonts.MessageBoxFont.FontFamily.Name Then
-                .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
-            End If
+            .Font = fntGrid
             ' Affects rows created from the template afterwards; existing rows keep their height.
             .RowTemplate.Height = CInt(.Font.Height * 1.5)
             'Highlight modified rows & reset style for other rows

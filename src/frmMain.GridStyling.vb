@@ -9,6 +9,9 @@ Partial Public Class frmMain
 
     'Statistics
 
+    ''' <summary>The three grids' font, made once so that each restyle sets the same one.</summary>
+    Private ReadOnly fntGrid As New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
+
     'Column width
 
     'Is there a file loaded?
@@ -93,9 +96,7 @@ Partial Public Class frmMain
         With gridRegistrations
 
             'Font
-            If .Font.SizeInPoints <> 10 OrElse .Font.Style <> FontStyle.Regular OrElse .Font.FontFamily.Name <> SystemFonts.MessageBoxFont.FontFamily.Name Then
-                .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
-            End If
+            .Font = fntGrid
 
             'set up the row height rather than letting it auto-size
             .RowTemplate.Height = CInt(.Font.Height * 1.5)
@@ -431,9 +432,7 @@ Partial Public Class frmMain
 
         With gridClasses
             'Font
-            If .Font.SizeInPoints <> 10 OrElse .Font.Style <> FontStyle.Regular OrElse .Font.FontFamily.Name <> SystemFonts.MessageBoxFont.FontFamily.Name Then
-                .Font = New Font(SystemFonts.MessageBoxFont.FontFamily, 10)
-            End If
+            .Font = fntGrid
 
             ' NOTE: Make sure you don't set the DefaultCellStyle of the row.
             'Change the cellstyle.padding of the header (adds space between the border and text)
