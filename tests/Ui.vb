@@ -22,6 +22,10 @@ Public Module Ui
             thUi.IsBackground = True
             thUi.SetApartmentState(ApartmentState.STA)
             thUi.Start()
+            ' A window still open when the run ends is disposed on this thread. Otherwise Mono
+            ' finalizes it at exit on its finalizer thread, which then lays out and frees its
+            ' controls and fonts there, and that can crash the process.
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Run(Sub() Application.OpenForms.Cast(Of Form).ToList().ForEach(Sub(f) f.Dispose()))
         End If
         Dim exFailed As Exception = Nothing
         Dim evDone As New ManualResetEventSlim(False)
