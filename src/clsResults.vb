@@ -292,6 +292,12 @@ Public Class clsResults
                 ' at position 1, meaning the athlete won their own track. Such an athlete is then
                 ' checked for the best overall score in the class.
                 Try
+                    ' A cache loaded for one class holds only this track, so every class is
+                    ' loaded for the comparison.
+                    If Trim(strClassName) <> "" Then
+                        dtRegs = Nothing
+                        GetAllResults(bSilent)
+                    End If
                     'compares across different tracks (i.e. sub-classes/track letters) but within a class
                     drContestants = dtRegs.Select("[CPA_Class] LIKE '" & MSAccessSafe(strOverallClass, True) & "%' AND [ValroDex_Overall_Score] > 0", "[ValroDex_Overall_Score] ASC")
                     ' The query takes every track whose class starts with the overall name and has

@@ -194,6 +194,8 @@ Partial Public Class frmMain
         Dim lngOrgCount As Int32 = 0
         Dim strOrgFolderName As String = ""
         Dim slClubs As New SortedList
+        ' Each organization's own list of clubs
+        Dim slOrgClubs As New SortedList
         Dim lngClubCount As Int32 = 0
 
         ' Club
@@ -213,44 +215,47 @@ Partial Public Class frmMain
             ' number, numbers folders in running order, with athletes sorted numerically (so 9
             ' comes before 10).
             sqlData.CommandText = "SELECT * FROM [MW_Registrations] "
-            sqlData.CommandText = sqlData.CommandText & "WHERE ([ValroDex_Score] <> '999' AND [ValroDex_Score] <> '888') "
+            ' As in the CSV export, the exclusion needs the ValroDex_Score column.
+            If GetOleDbColumns("MW_Registrations").ContainsKey("ValroDex_Score") Then
+                sqlData.CommandText = sqlData.CommandText & "WHERE ([ValroDex_Score] <> '999' AND [ValroDex_Score] <> '888') "
+            End If
             sqlData.CommandText = sqlData.CommandText & "ORDER BY [ShowSortOrder] ASC, VAL([CPA_Athlete_Number]) ASC"
 
             ' Execute the Query
             ardData = sqlData.ExecuteReader
 
-            ' CPA_Class is split on " - " into an organization part and a club part; each row
-            ' needs both, because index 1 is read without a length check.
+            ' CPA_Class is split on " - " into an organization part and a club part; as in the
+            ' CSV export, a row without both is skipped.
             Do While ardData.Read
 
                 ' Organization/Club
                 strJunk = Split(Trim(ardData.Item("CPA_Class").ToString), " - ")
+                If strJunk.Length < 2 Then Continue Do
 
                 ' New Organization?
                 If Not slOrgs.ContainsKey(Trim(strJunk(0)).ToUpper) Then
                     ' Increment Counter
                     lngOrgCount += 1
-                    ' Add Organization to the List
-                    slOrgs.Add(Trim(strJunk(0)).ToUpper, Trim(strJunk(0)).ToUpper)
+                    ' Add Organization to the List, with its number
+                    slOrgs.Add(Trim(strJunk(0)).ToUpper, lngOrgCount)
 
                     ' New Sub-List of Clubs
-                    slClubs = New SortedList
-                    ' A new organization starts a fresh club list, so club numbering restarts at
-                    ' 01 within each organization.
-                    lngClubCount = 0
+                    slOrgClubs.Add(Trim(strJunk(0)).ToUpper, New SortedList)
                 End If
+                ' An organization met again after another one keeps its number and its clubs;
+                ' club numbering restarts at 01 within each organization.
+                slClubs = slOrgClubs(Trim(strJunk(0)).ToUpper)
 
                 ' Club names are compared trimmed and upper-cased, so "Open" and "OPEN" under one
                 ' organization share one number and one folder.
                 If Not slClubs.ContainsKey(Trim(strJunk(1)).ToUpper) Then
-                    ' Increment Counter
-                    lngClubCount += 1
-                    ' Add Club to the List
-                    slClubs.Add(Trim(strJunk(1)).ToUpper, Trim(strJunk(1)).ToUpper)
+                    ' Add Club to the List, with the next number
+                    slClubs.Add(Trim(strJunk(1)).ToUpper, slClubs.Count + 1)
                 End If
+                lngClubCount = slClubs(Trim(strJunk(1)).ToUpper)
 
                 ' Organization "directory string" (when full exported path is created)
-                strOrgFolderName = FolderNameSafe(lngOrgCount.ToString.PadLeft(2, "0") & " - " & Trim(strJunk(0).ToString))
+                strOrgFolderName = FolderNameSafe(slOrgs(Trim(strJunk(0)).ToUpper).ToString.PadLeft(2, "0") & " - " & Trim(strJunk(0).ToString))
 
                 ' Create ZIP output path
                 If Not System.IO.Directory.Exists(strExportTempDir & strOrgFolderName) Then

@@ -368,12 +368,10 @@ Partial Public Class frmMain
                             .cbCountry.Visible = True
                             .Height = 580
                             ' The height group box is shown only when both pro and admin flags are
-                            ' set and ProAthleteHeight returns True for the selected athlete's
-                            ' number. The dialog grows by the box's height, for example 580 + 60 =
+                            ' set, an athlete row is selected and ProAthleteHeight returns True for
+                            ' its number. The dialog grows by the box's height, for example 580 + 60 =
                             ' 640.
-                            If bIFBBProMode And bNPCAdminMode Then
-                                ' This reads SelectedRows(0) directly, so it needs an athlete row
-                                ' selected whenever both flags are True.
+                            If bIFBBProMode And bNPCAdminMode AndAlso gridAthletes.SelectedRows.Count > 0 Then
                                 If ProAthleteHeight(gridAthletes.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
                                     .Height = .Height + .gbHeight.Height
                                     .gbHeight.Visible = True
@@ -387,7 +385,7 @@ Partial Public Class frmMain
                             .GroupBox2.Height = .GroupBox2.Height - 46
                             'don't display the heights group in national/veteran mode...
                             .Height = 535
-                            If bIFBBProMode And bNPCAdminMode Then
+                            If bIFBBProMode And bNPCAdminMode AndAlso gridAthletes.SelectedRows.Count > 0 Then
                                 If ProAthleteHeight(gridAthletes.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
                                     .Height = .Height + .gbHeight.Height
                                     .gbHeight.Visible = True
@@ -438,7 +436,7 @@ Partial Public Class frmMain
                             .lblCountry.Visible = True
                             .cbCountry.Visible = True
                             .Height = 580
-                            If bIFBBProMode And bNPCAdminMode Then
+                            If bIFBBProMode And bNPCAdminMode AndAlso gridRegistrations.SelectedRows.Count > 0 Then
                                 If ProAthleteHeight(gridRegistrations.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
                                     .Height = .Height + .gbHeight.Height
                                     .gbHeight.Visible = True
@@ -451,7 +449,7 @@ Partial Public Class frmMain
                             ' fixed. For example, a combo height of 21 gives 565 - 26 = 539.
                             .Height = 565 - (.cbCountry.Height + 5)
                             'don't display the heights group in national/veteran mode...
-                            If bIFBBProMode And bNPCAdminMode Then
+                            If bIFBBProMode And bNPCAdminMode AndAlso gridRegistrations.SelectedRows.Count > 0 Then
                                 If ProAthleteHeight(gridRegistrations.SelectedRows(0).Cells("CPA_Athlete_Number").Value.ToString) Then
                                     .Height = .Height + .gbHeight.Height
                                     .gbHeight.Visible = True

@@ -223,16 +223,16 @@ Public Class frmPlacingsPreview
                         bProModified = True
                     End If
                     If bProModified = True Then
-                        ' Key offsets set the order of the appended rows. A no-show adds 999 to
-                        ' the number and a disqualification adds 888; anything else keeps the
-                        ' plain number. Athlete 200 pending gives 200, athlete 5 disqualified
-                        ' gives 893, and athlete 120 no-show gives 1119, which is also their
-                        ' order.
+                        ' Key offsets set the order of the appended rows. A no-show adds
+                        ' 99900000 to the number and a disqualification adds 88800000, so no two
+                        ' athletes share a key; anything else keeps the plain number. Athlete 200
+                        ' pending gives 200, athlete 5 disqualified gives 88800005, and athlete
+                        ' 120 no-show gives 99900120, which is also their order.
                         If slTemp99.ContainsKey(CInt(da.Key)) = False Then
                             If CInt(Val(Trim(arRegInfo(2)))) = 999 Then
-                                slTemp99.Add(999 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
+                                slTemp99.Add(99900000 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             ElseIf CInt(Val(Trim(arRegInfo(2)))) = 888 Then
-                                slTemp99.Add(888 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
+                                slTemp99.Add(88800000 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             Else
                                 slTemp99.Add(CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             End If
@@ -253,19 +253,19 @@ Public Class frmPlacingsPreview
                         ' the bound add no row.
                         If slTemp99.ContainsKey(CInt(Split(da.Key, "|")(1))) = False Then
                             If CInt(Val(Trim(arRegInfo(2)))) = 999 Then
-                                slTemp99.Add(999 + CInt(Split(da.Key, "|")(1)), Split(da.Key, "|")(1) & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
+                                slTemp99.Add(99900000 + CInt(Split(da.Key, "|")(1)), Split(da.Key, "|")(1) & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             ElseIf CInt(Val(Trim(arRegInfo(2)))) = 888 Then
-                                slTemp99.Add(888 + CInt(Split(da.Key, "|")(1)), Split(da.Key, "|")(1) & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
+                                slTemp99.Add(88800000 + CInt(Split(da.Key, "|")(1)), Split(da.Key, "|")(1) & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             End If
                         End If
                     Else
-                        ' Same key offsets as the pro branch: 999 or 888 is added for NS or DQ,
-                        ' and the plain number is kept otherwise.
+                        ' Same key offsets as the pro branch: 99900000 or 88800000 is added for NS
+                        ' or DQ, and the plain number is kept otherwise.
                         If slTemp99.ContainsKey(CInt(da.Key)) = False Then
                             If CInt(Val(Trim(arRegInfo(2)))) = 999 Then
-                                slTemp99.Add(999 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
+                                slTemp99.Add(99900000 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             ElseIf CInt(Val(Trim(arRegInfo(2)))) = 888 Then
-                                slTemp99.Add(888 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
+                                slTemp99.Add(88800000 + CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             Else
                                 slTemp99.Add(CInt(da.Key), da.Key & Chr(25) & Trim(arRegInfo(1)) & Chr(25) & Trim(arRegInfo(2)))
                             End If
@@ -1020,7 +1020,7 @@ Public Class frmPlacingsPreview
             If bFitnessScoringMode = True Or frmMain.bIFBBProMode = True Then
                 If bFitnessScoringMode = True Then
                     drNew("R1") = dr.Cells("R1").Value
-                    drNew("R2") = dr.Cells("Placing").Value
+                    drNew("R2") = dr.Cells("R2").Value
                 ElseIf frmMain.bIFBBProMode = True Then
                     If Me.strProDivCode = "MBB" Or Me.strProDivCode = "FIT" Then
                         drNew("R1") = dr.Cells("R1").Value

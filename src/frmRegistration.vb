@@ -910,8 +910,8 @@ Public Class frmRegistration
         Dim strError As String = ""
         If Trim(cbAthlete.Text) = "" Then strError += "[Athlete]" & vbCrLf
         If Trim(txtAthleteNumber.Text) = "" Then strError += "[Athlete Number]" & vbCrLf
-        If Trim(txtFirstName.Text) = "" And (Trim(txtFirstName.Text).Length > 2 Or bNameLengthOverride) Then strError += "[First Name]" & vbCrLf
-        If Trim(txtLastName.Text) = "" And (Trim(txtLastName.Text).Length > 2 Or bNameLengthOverride) Then strError += "[Last Name]" & vbCrLf
+        If Trim(txtFirstName.Text) = "" And (Trim(txtFirstName.Text).Length < 2 Or bNameLengthOverride) Then strError += "[First Name]" & vbCrLf
+        If Trim(txtLastName.Text) = "" And (Trim(txtLastName.Text).Length < 2 Or bNameLengthOverride) Then strError += "[Last Name]" & vbCrLf
         If Trim(txtAge.Text) = "" Then strError += "[Age]" & vbCrLf
         If Trim(cbClass.Text) = "" And Not bEditAthleteMode Then strError += "[Class]"
 
@@ -1518,7 +1518,8 @@ Public Class frmRegistration
                             If Not bNotesProperty Or Not bCPANumberProperty Or Not bHeightProperty Then
                                 ' Athlete-level fields that changed are then written to every row
                                 ' carrying the athlete's key.
-                                myCmd.CommandText = "UPDATE [MW_Registrations] SET [Athlete_Notes] = '" & MSAccessSafe(txtNotes.Text, True) & "', [HeightVal] = '" & MSAccessSafe(strThisHtVal, True) & "', [CPA_Number] = '" & MSAccessSafe(txtCPANumber.Text, True) & "' WHERE [Email_Address] = '" & MSAccessSafe(strUniqueID, True) & "'"
+                                ' As with the class unchanged, a blank height keeps the stored one.
+                                myCmd.CommandText = "UPDATE [MW_Registrations] SET [Athlete_Notes] = '" & MSAccessSafe(txtNotes.Text, True) & "', " & IIf(Trim(strThisHtVal) = "", "", "[HeightVal] = '" & MSAccessSafe(strThisHtVal, True) & "', ") & "[CPA_Number] = '" & MSAccessSafe(txtCPANumber.Text, True) & "' WHERE [Email_Address] = '" & MSAccessSafe(strUniqueID, True) & "'"
                                 myCmd.ExecuteNonQuery()
                             End If
 

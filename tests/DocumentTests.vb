@@ -335,12 +335,22 @@ Public Class DocumentTests
                        xJson = XElement.Load(JsonReaderWriterFactory.CreateJsonReader(File.ReadAllBytes(Path.Combine(strOut, "Spring Classic - NPC News Online Results (No Placings).json")), XmlDictionaryReaderQuotas.Max))
                        Assert.Equal({"11", "12", "21", "22"}, xJson.Element("entries").Elements().Select(Function(x) x.Element("athlete").Element("competitor_number").Value))
                        Assert.All(xJson.Descendants("placement"), Sub(x) Assert.Equal("", x.Value))
+                       ' Men's Bodybuilding comes again after Bikini in running order; a class without " - " has no folder.
+                       EventFiles.Exec(fm.cnEventFile, "INSERT INTO [MW_Registrations] ([First_Name], [Last_Name], [CPA_Class], [CPA_Athlete_Number], [ShowSortOrder], [ValroDex_Score]) VALUES ('Gus', 'Hart', 'Men''s Bodybuilding - Open', '13', '5', '5'), ('Hal', 'Ray', 'Posing Routine', '14', '6', '5')")
                        seen = Answer(fm, "Save", DialogResult.No)
                        fm.CreateNPCNewsOnlineZipFoldersToolStripMenuItem.PerformClick()
                        Using zip = Ionic.Zip.ZipFile.Read(Path.Combine(strOut, "Spring Classic - NPC News Online Zip Folders.zip"))
                            Assert.Equal({"01 - Men's Bodybuilding/", "01 - Men's Bodybuilding/01 - Open/", "01 - Men's Bodybuilding/01 - Open/0011 - Adam Stone/", "01 - Men's Bodybuilding/01 - Open/0012 - Ben Rivers/",
                                          "01 - Men's Bodybuilding/02 - Masters/", "01 - Men's Bodybuilding/02 - Masters/0011 - Adam Stone/", "01 - Men's Bodybuilding/02 - Masters/0012 - Ben Rivers/", "02 - Bikini/", "02 - Bikini/01 - Class A/",
-                                         "02 - Bikini/01 - Class A/0011 - Adam Stone/", "02 - Bikini/01 - Class A/0021 - Cara Hill/", "02 - Bikini/02 - Class B/", "02 - Bikini/02 - Class B/0022 - Dana Lake/"}, zip.EntryFileNames)
+                                         "02 - Bikini/01 - Class A/0011 - Adam Stone/", "02 - Bikini/01 - Class A/0021 - Cara Hill/", "02 - Bikini/02 - Class B/", "02 - Bikini/02 - Class B/0022 - Dana Lake/", "01 - Men's Bodybuilding/01 - Open/0013 - Gus Hart/"}, zip.EntryFileNames)
+                       End Using
+                       ' A file not yet scored has no score column: every registration gets its folder.
+                       EventFiles.Exec(fm.cnEventFile, "ALTER TABLE [MW_Registrations] DROP COLUMN [ValroDex_Score]")
+                       File.Delete(Path.Combine(strOut, "Spring Classic - NPC News Online Zip Folders.zip"))
+                       seen = Answer(fm, "Save", DialogResult.No)
+                       fm.CreateNPCNewsOnlineZipFoldersToolStripMenuItem.PerformClick()
+                       Using zip = Ionic.Zip.ZipFile.Read(Path.Combine(strOut, "Spring Classic - NPC News Online Zip Folders.zip"))
+                           Assert.Contains("02 - Bikini/02 - Class B/0030 - Eve Park/", zip.EntryFileNames)
                        End Using
                    Finally
                        EventFiles.CloseMainWindow(fm)

@@ -159,6 +159,7 @@ Public Class RegistrationTests
                Sub(fm)
                    Dim iRow = RowOf(fm.gridRegistrations, "21")
                    SelectRow(fm.gridRegistrations, iRow)
+                   EventFiles.Exec(fm.cnEventFile, "UPDATE [MW_Registrations] SET [HeightVal] = '70' WHERE [CPA_Athlete_Number] = '21'")
                    OnDialog(Of frmRegistration)(Sub(reg)
                                                     Assert.Equal("Edit Registration", reg.Text)
                                                     ' Locked: only the original group is offered.
@@ -166,12 +167,14 @@ Public Class RegistrationTests
                                                     reg.btnLockCategory.PerformClick()
                                                     Assert.Contains("WOMEN'S FIGURE - Open", reg.cbClass.Items.Cast(Of String))
                                                     reg.cbClass.Text = "WOMEN'S FIGURE - Open"
+                                                    reg.txtNotes.Text = "Late entry"
                                                     reg.btnAdd.PerformClick()
                                                 End Sub)
                    Ui.Raise(fm.gridRegistrations, "OnCellDoubleClick", New DataGridViewCellEventArgs(fm.gridRegistrations.Columns("Full_Name").Index, iRow))
                    Assert.Equal("FIG-O", fm.gridRegistrations.Rows(RowOf(fm.gridRegistrations, "21")).Cells("CPA_Class_Code").Value)
                End Sub)
-        Assert.Equal("Women's Figure - Open|1", Query(strFile, "SELECT [CPA_Class] || '|' || [RecordStatus] FROM [MW_Registrations] WHERE [CPA_Athlete_Number] = '21'"))
+        ' The notes changed with the class are written; the height, not shown, is kept.
+        Assert.Equal("Women's Figure - Open|1|Late entry|70", Query(strFile, "SELECT [CPA_Class] || '|' || [RecordStatus] || '|' || [Athlete_Notes] || '|' || [HeightVal] FROM [MW_Registrations] WHERE [CPA_Athlete_Number] = '21'"))
         Assert.Equal("21", Query(strFile, "SELECT [AthleteNum] FROM [MW_FileLog] WHERE [LogType] = 'EDIT REGISTRATION'"))
     End Sub
 
@@ -370,7 +373,7 @@ Public Class RegistrationTests
                    OnDialog(Of frmRegistration)(Sub(reg)
                                                     Dim seen = Ui.CloseNextDialog()
                                                     reg.btnAdd.PerformClick()
-                                                    Assert.Contains("Please enter the following missing information:" & vbCrLf & vbCrLf & "[Athlete Number]" & vbCrLf & "[Age]" & vbCrLf & "[Class]", seen())
+                                                    Assert.Contains("Please enter the following missing information:" & vbCrLf & vbCrLf & "[Athlete Number]" & vbCrLf & "[First Name]" & vbCrLf & "[Last Name]" & vbCrLf & "[Age]" & vbCrLf & "[Class]", seen())
                                                     reg.txtAthleteNumber.Text = "12"
                                                     reg.txtFirstName.Text = "Eve"
                                                     reg.txtLastName.Text = "Lane"

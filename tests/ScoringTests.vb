@@ -312,7 +312,8 @@ Public Class ScoringTests
 
     <Fact>
     Public Sub NoShowAndDisqualifiedGetNoPlacingsRowAndComeLastInThePreview()
-        Dim strFile = ScoringFile()
+        ' Fay (DQ below) is #134, 111 above Eve's #23 (NS).
+        Dim strFile = ScoringFile("UPDATE [MW_Registrations] SET [CPA_Athlete_Number] = '134' WHERE [ID] = 7")
         Dim strPreview As String = ""
         EnterScores(strFile, Function(fm) fm.EnterPrejudgingScoresToolStripMenuItem,
                     Sub(f)
@@ -338,7 +339,7 @@ Public Class ScoringTests
                         f.bChangesMade = False
                         f.btnCancel.PerformClick()
                     End Sub)
-        Assert.Equal("1 11 11;2 21 12;16 22 80;DQ 24 DQ;NS 23 NS", strPreview)
+        Assert.Equal("1 11 11;2 21 12;16 22 80;DQ 134 DQ;NS 23 NS", strPreview)
     End Sub
 
     <Fact>
@@ -609,12 +610,17 @@ Public Class ScoringTests
     Public Sub ResultsForTheExportsReadTheClassAndAthleteNumber()
         Dim strFile = ScoringFile(AddColumns("ValroDex_Score", "ValroDex_Overall_Score").Concat({"UPDATE [MW_Registrations] SET [ValroDex_Score] = CAST(30 - [ID] AS TEXT)",
             "INSERT INTO [MW_Registrations] ([First_Name], [Last_Name], [Email_Address], [DOB], [CPA_Class], [CPA_Class_Code], [CPA_Athlete_Number], [ShowSortOrder], [RecordStatus], [ValroDex_Score], [ValroDex_Overall_Score]) VALUES ('Gus', 'Lane', 'gus@example.com', '30', 'Men''s Bodybuilding - Open', 'MBB-O', '13', '1', '1', '3', '')",
-            "UPDATE [MW_Registrations] SET [ValroDex_Score] = [ID], [ValroDex_Overall_Score] = [ID] WHERE [ID] < 3"}).ToArray())
+            "UPDATE [MW_Registrations] SET [ValroDex_Score] = [ID], [ValroDex_Overall_Score] = [ID] WHERE [ID] < 3",
+            "INSERT INTO [MW_Registrations] ([First_Name], [Last_Name], [Email_Address], [DOB], [CPA_Class], [CPA_Class_Code], [CPA_Athlete_Number], [ShowSortOrder], [RecordStatus], [ValroDex_Score], [ValroDex_Overall_Score]) VALUES ('Hal', 'Lane', 'hal@example.com', '30', 'Bikini - Class B', 'BIK-B', '25', '4', '1', '1', '2')",
+            "UPDATE [MW_Registrations] SET [ValroDex_Overall_Score] = '5' WHERE [ID] = 7"}).ToArray())
         Ui.Run(Sub()
                    Dim fm = EventFiles.OpenInMainWindow(strFile)
                    Try
                        Dim r = New ValroDex.clsResults With {.objConn = fm.cnEventFile}.GetContestResult("4", True, "Bikini - Class A")
                        Assert.Equal("11 Bikini Class A 4 26", String.Join(" ", r.strAthleteNum, r.strCategory, r.strClass, r.strPlacing, r.strTotalScore))
+                       ' Fay wins Class A, but Hal of Class B has the better overall score.
+                       r = New ValroDex.clsResults With {.objConn = fm.cnEventFile}.GetContestResult("7", True, "Bikini - Class A")
+                       Assert.Equal("1 False", r.strPlacing & " " & r.bOverall)
                        ' Pro Open: Ben's 2 + 2 ranks behind Adam's 1 + 1, and #13, out of the finals with 3, takes no place.
                        r = New ValroDex.clsResults With {.objConn = fm.cnEventFile, .bIFBBProMode = True}.GetContestResult("2", True, "Men's Bodybuilding - Open")
                        Assert.Equal("2", r.strPlacing)
